@@ -16,7 +16,6 @@ Namespace DataDynamics.ActiveReports
         Public Property Width As Single
         Public Property Height As Single
         Public Property Visible As Boolean = True
-        Public Property Tag As Object
     End Class
 
     ''' <summary>Label と TextBox 共通の文字コントロール。</summary>

@@ -14,7 +14,9 @@ Namespace DataDynamics.ActiveReports
         Public Property MarginTop As Single = 0.4F
         Public Property MarginRight As Single = 0.4F
         Public Property MarginBottom As Single = 0.4F
-        ''' <summary>印刷先。PrinterName が空のままなら既定のプリンター。</summary>
+        ''' <summary>印刷先のプリンター名。空なら既定のプリンター。Print のときに PrinterSettings へ入れる。</summary>
+        Public Property PrinterName As String = ""
+        ''' <summary>印刷の設定（部数など）。</summary>
         Public Property PrinterSettings As New PrinterSettings
         Public Property Name As String = "SK5015"
 
@@ -22,6 +24,13 @@ Namespace DataDynamics.ActiveReports
         Public Sub Print()
             If Pages.Count = 0 Then Exit Sub
             Dim intNo As Integer = 0
+            'Mono は見つからないプリンター名の代入で NullReferenceException を出すので、ここで揃える
+            Try
+                If PrinterName <> "" Then PrinterSettings.PrinterName = PrinterName
+            Catch ex As NullReferenceException
+                Throw New InvalidPrinterException(PrinterSettings)
+            End Try
+            If Not PrinterSettings.IsValid Then Throw New InvalidPrinterException(PrinterSettings)
             Using pd As New PrintDocument
                 pd.DocumentName = Name
                 pd.PrinterSettings = PrinterSettings
@@ -119,7 +128,7 @@ Namespace DataDynamics.ActiveReports
                             sf.Alignment = If(d.Align = TextAlignment.Right, StringAlignment.Far,
                                            If(d.Align = TextAlignment.Center, StringAlignment.Center, StringAlignment.Near))
                             '左右に少し余白
-                            Dim sngPad As Single = 0.02F * dpi
+                            Dim sngPad As Single = 0.035F * dpi
                             Dim rc As New RectangleF(d.X * dpi + sngPad, d.Y * dpi, d.W * dpi - sngPad * 2, d.H * dpi)
                             Using br As New SolidBrush(d.Color)
                                 g.DrawString(strText, dicFont(d.Font), br, rc, sf)

@@ -7,7 +7,7 @@ Namespace DataDynamics.ActiveReports
 
         Private WithEvents mpnl As New Panel
         Private mDoc As Document
-        Private msngDpi As Single = 96
+        Private Const C_DPI As Single = 96
 
         Public Sub New()
             mpnl.Dock = DockStyle.Fill
@@ -27,17 +27,6 @@ Namespace DataDynamics.ActiveReports
             End Set
         End Property
 
-        ''' <summary>表示の倍率（1 = 96dpi）。</summary>
-        Public Property Zoom As Single
-            Get
-                Return msngDpi / 96.0F
-            End Get
-            Set(ByVal value As Single)
-                msngDpi = 96.0F * Math.Max(0.25F, value)
-                subRefresh()
-            End Set
-        End Property
-
         Private Sub subRefresh()
             mpnl.SuspendLayout()
             Dim arr(mpnl.Controls.Count - 1) As Control
@@ -52,7 +41,7 @@ Namespace DataDynamics.ActiveReports
                 Dim intY As Integer = 10
                 For Each pg As Page In mDoc.Pages
                     Dim pic As New PictureBox
-                    pic.Image = pg.ToBitmap(msngDpi)
+                    pic.Image = pg.ToBitmap(C_DPI)
                     pic.SizeMode = PictureBoxSizeMode.AutoSize
                     pic.BorderStyle = BorderStyle.FixedSingle
                     pic.Location = New Point(10, intY)
