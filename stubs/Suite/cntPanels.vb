@@ -18,9 +18,16 @@ Namespace cntHaedPanel
             mlblPrinter.SetBounds(8, 82, 1000, 18)
             For Each lbl As Label In New Label() {mlblTitle, mlblInfo, mlblPrinter}
                 lbl.ForeColor = Color.White
-                lbl.Anchor = AnchorStyles.Left Or AnchorStyles.Right Or AnchorStyles.Top
                 Me.Controls.Add(lbl)
             Next
+        End Sub
+
+        Protected Overrides Sub OnResize(e As EventArgs)
+            MyBase.OnResize(e)
+            If mlblTitle Is Nothing Then Exit Sub
+            mlblTitle.Width = Me.Width
+            mlblInfo.Width = Me.Width - 16
+            mlblPrinter.Width = Me.Width - 16
         End Sub
 
         Public Sub mcntHP_Init()

@@ -1,0 +1,157 @@
+Imports System.Threading
+Imports MySqlConnector
+
+<Assembly: CollectionBehavior(DisableTestParallelization:=True)>
+
+''' <summary>
+''' Runs SK5015 as its start does (ModSK5015_Main.Main on an STA thread) and drives its forms from
+''' the test thread: actions go to the UI thread with Invoke, or BeginInvoke when they open a modal
+''' dialog. The settings and message files are put beside the host executable, where the program
+''' looks for them (Application.StartupPath).
+''' </summary>
+Public NotInheritable Class ProgramDriver
+    Implements IDisposable
+
+    Public Const Timeout As Integer = 30000
+    Public Shared ReadOnly IniDir As String = Path.Combine(Application.StartupPath, "INI")
+    Private mThread As Thread
+    Public Failure As Exception
+
+    ''' <summary>Fresh settings and messages; the screen definition is written anew unless one is given.</summary>
+    Public Shared Sub PrepareIni(Optional strDefinition As String = Nothing)
+        Directory.CreateDirectory(IniDir)
+        For Each strFile In Directory.GetFiles(Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "INI"))
+            File.Copy(strFile, Path.Combine(IniDir, Path.GetFileName(strFile)), True)
+        Next
+        Dim strDef = Path.Combine(IniDir, "SK5015_店日別売上表.xml")
+        If strDefinition Is Nothing Then
+            File.Delete(strDef)
+        Else
+            File.WriteAllText(strDef, strDefinition, Text.Encoding.GetEncoding("Shift_JIS"))
+        End If
+    End Sub
+
+    Public Shared Function ReadIni(strName As String) As String
+        Return File.ReadAllText(Path.Combine(IniDir, strName), Text.Encoding.GetEncoding("Shift_JIS"))
+    End Function
+
+    Public Sub Start()
+        mThread = New Thread(Sub()
+                                 Try
+                                     SK5015.ModSK5015_Main.Main()
+                                 Catch ex As Exception
+                                     Failure = ex
+                                 End Try
+                             End Sub)
+        mThread.SetApartmentState(ApartmentState.STA)
+        mThread.IsBackground = True
+        mThread.Start()
+    End Sub
+
+    Private Shared Function OpenForms() As List(Of Form)
+        For intTry = 1 To 5
+            Try
+                Return Application.OpenForms.Cast(Of Form)().ToList()
+            Catch ex As InvalidOperationException
+                Thread.Sleep(20)
+            End Try
+        Next
+        Return New List(Of Form)
+    End Function
+
+    ''' <summary>The topmost visible form that fits, once it is shown.</summary>
+    Public Function WaitFor(Of T As Form)(Optional fncWhere As Func(Of T, Boolean) = Nothing) As T
+        Dim dtEnd = Now.AddMilliseconds(Timeout)
+        Do
+            If Failure IsNot Nothing Then Throw New Exception("the program failed", Failure)
+            Dim frm = OpenForms().OfType(Of T)().LastOrDefault(Function(f) f.Visible AndAlso f.IsHandleCreated AndAlso (fncWhere Is Nothing OrElse fncWhere(f)))
+            If frm IsNot Nothing Then
+                Thread.Sleep(150)
+                Return frm
+            End If
+            Thread.Sleep(50)
+        Loop While Now < dtEnd
+        Throw New TimeoutException("no " & GetType(T).Name & " shown; open: " & String.Join(", ", OpenForms().Select(Function(f) f.GetType().Name & If(f.Visible, "", "(hidden)"))))
+    End Function
+
+    ''' <summary>A form of the given type name (for the runtime's own dialogs, such as the message box).</summary>
+    Public Function WaitForNamed(strTypeName As String) As Form
+        Dim dtEnd = Now.AddMilliseconds(Timeout)
+        Do
+            Dim frm = OpenForms().LastOrDefault(Function(f) f.Visible AndAlso f.GetType().Name = strTypeName)
+            If frm IsNot Nothing Then
+                Thread.Sleep(150)
+                Return frm
+            End If
+            Thread.Sleep(50)
+        Loop While Now < dtEnd
+        Throw New TimeoutException("no " & strTypeName & " shown")
+    End Function
+
+    Public Sub Run(ctl As Control, act As Action)
+        ctl.Invoke(act)
+    End Sub
+
+    Public Function Read(Of T)(ctl As Control, fnc As Func(Of T)) As T
+        Return CType(ctl.Invoke(fnc), T)
+    End Function
+
+    ''' <summary>For an action that opens a modal dialog: it returns at once.</summary>
+    Public Sub Post(ctl As Control, act As Action)
+        ctl.BeginInvoke(act)
+        Thread.Sleep(100)
+    End Sub
+
+    ''' <summary>Answers the message box that is shown with the button whose text fits.</summary>
+    Public Function AnswerMessage(strButton As String) As String
+        Dim frm = WaitForNamed("MessageBoxForm")
+        Return Read(frm, Function()
+                             Dim strText = String.Join(" ", AllControls(frm).Where(Function(c) Not TypeOf c Is Button).Select(Function(c) c.Text))
+                             AllControls(frm).OfType(Of Button)().First(Function(b) b.Text.Replace("&", "") = strButton).PerformClick()
+                             Return strText
+                         End Function)
+    End Function
+
+    Public Shared Function AllControls(ctl As Control) As IEnumerable(Of Control)
+        Return ctl.Controls.Cast(Of Control)().SelectMany(Function(c) {c}.Concat(AllControls(c)))
+    End Function
+
+    Public Function Ended(Optional intMs As Integer = Timeout) As Boolean
+        Return mThread.Join(intMs)
+    End Function
+
+    Public Sub Dispose() Implements IDisposable.Dispose
+        If mThread IsNot Nothing AndAlso mThread.IsAlive Then
+            For Each frm In OpenForms()
+                Try
+                    frm.BeginInvoke(New Action(Sub() frm.Close()))
+                Catch ex As Exception
+                End Try
+            Next
+            mThread.Join(5000)
+        End If
+    End Sub
+
+    '---------------------------------------------------------------------
+    'Database: the schema of sql/schema.sql, reset and seeded by the tests
+    '---------------------------------------------------------------------
+    Public Const ConnectionString As String = "Server=localhost;Database=sk5015;User ID=sk5015;Password=sk5015"
+
+    Public Shared Sub Sql(strSql As String, ParamArray objValues() As Object)
+        Using cnn As New MySqlConnection(ConnectionString)
+            cnn.Open()
+            Using cmd As New MySqlCommand(strSql, cnn)
+                For intI = 0 To objValues.Length - 1
+                    cmd.Parameters.AddWithValue("@p" & intI, objValues(intI))
+                Next
+                cmd.ExecuteNonQuery()
+            End Using
+        End Using
+    End Sub
+
+    Public Shared Sub ClearData()
+        For Each strTable In {"URTZM", "URTZT", "YOSAN", "TENPO", "BUMON", "SIIRE", "MAKER", "KISETU"}
+            Sql("DELETE FROM " & strTable)
+        Next
+    End Sub
+End Class
