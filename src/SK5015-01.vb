@@ -301,7 +301,8 @@ Public Class mFrmSK5015_店日別売上表
         Dim obj As System.Windows.Forms.IDataObject
 
         obj = System.Windows.Forms.Clipboard.GetDataObject()
-        If obj.GetDataPresent(System.Windows.Forms.DataFormats.Bitmap) = True Then
+        ' An empty clipboard gives no data object.
+        If obj IsNot Nothing AndAlso obj.GetDataPresent(System.Windows.Forms.DataFormats.Bitmap) = True Then
             'ビットマップデータを取得して。ファイルに保存する
             Dim bmp As System.Drawing.Bitmap = CType(obj.GetData(System.Windows.Forms.DataFormats.Bitmap), System.Drawing.Bitmap)
 
