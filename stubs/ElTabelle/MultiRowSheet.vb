@@ -17,6 +17,7 @@ Namespace GrapeCity.Win.ElTabelle
 
         Private WithEvents mgrd As SheetGrid
         Private mtmpData As TemplateData
+        Private ReadOnly mlstRows As New List(Of DataGridViewRow)  '全レコードの行。隠した行はグリッドから外して持つ
         Private mintMaxMRows As Integer
         Private mblnInit As Boolean             'BeginInit～EndInit の間
         Private mblnBuild As Boolean            '行・列を作り直している間
@@ -107,17 +108,19 @@ Namespace GrapeCity.Win.ElTabelle
         Default Public ReadOnly Property Item(ByVal record As Integer, ByVal key As String) As Cell
             Get
                 Dim def As CellTemplate = fncDef(key)
-                Return New Cell(mgrd(def.Column, record * mtmpData.RowCount + def.Row), def.Format)
+                Return New Cell(mlstRows(record * mtmpData.RowCount + def.Row).Cells(def.Column), def.Format)
             End Get
         End Property
 
         Public Property ActivePosition As MPosition
             Get
                 If mgrd.CurrentCell Is Nothing Then Return Nothing
-                Return fncPosition(mgrd.CurrentCell.RowIndex, mgrd.CurrentCell.ColumnIndex)
+                Dim intIdx As Integer = mlstRows.IndexOf(mgrd.CurrentCell.OwningRow)
+                Return New MPosition(intIdx \ mtmpData.RowCount, mgrd.CurrentCell.ColumnIndex, intIdx Mod mtmpData.RowCount)
             End Get
             Set(ByVal value As MPosition)
-                mgrd.CurrentCell = mgrd(value.Column, value.MRow * mtmpData.RowCount + value.Row)
+                Dim row As DataGridViewRow = mlstRows(value.MRow * mtmpData.RowCount + value.Row)
+                If row.Index >= 0 Then mgrd.CurrentCell = row.Cells(value.Column)
             End Set
         End Property
 
@@ -140,9 +143,21 @@ Namespace GrapeCity.Win.ElTabelle
         End Property
 
         Friend Sub subRowHeight(ByVal intRecord As Integer, ByVal intRow As Integer, ByVal intHeight As Integer)
-            Dim row As DataGridViewRow = mgrd.Rows(intRecord * mtmpData.RowCount + intRow)
-            If intHeight > 0 Then row.Height = intHeight
-            row.Visible = (intHeight > 0)
+            ' Hidden rows are taken out of the grid: Mono's grid scrolls as if hidden rows had height.
+            Dim intIdx As Integer = intRecord * mtmpData.RowCount + intRow
+            Dim row As DataGridViewRow = mlstRows(intIdx)
+            If intHeight <= 0 Then
+                If row.Index >= 0 Then mgrd.Rows.Remove(row)
+                Return
+            End If
+            row.Height = intHeight
+            If row.Index >= 0 Then Return
+            Dim intAt As Integer = 0
+            For intI As Integer = 0 To intIdx - 1
+                If mlstRows(intI).Index >= 0 Then intAt += 1
+            Next
+            mgrd.Rows.Insert(intAt, row)
+            mlstRows(intIdx) = mgrd.Rows(intAt)
         End Sub
 
         Private Function fncDef(ByVal strKey As String) As CellTemplate
@@ -151,14 +166,11 @@ Namespace GrapeCity.Win.ElTabelle
             Return def
         End Function
 
-        Private Function fncPosition(ByVal intGridRow As Integer, ByVal intColumn As Integer) As MPosition
-            Return New MPosition(intGridRow \ mtmpData.RowCount, intColumn, intGridRow Mod mtmpData.RowCount)
-        End Function
-
         '列をテンプレートから作る
         Private Sub sub列作成()
             mblnBuild = True
             mgrd.Rows.Clear()
+            mlstRows.Clear()
             mgrd.Columns.Clear()
             mposLast = Nothing
             mblnBuild = False
@@ -182,14 +194,17 @@ Namespace GrapeCity.Win.ElTabelle
             If mtmpData Is Nothing OrElse mgrd.ColumnCount = 0 Then Return
             mblnBuild = True
             Dim intRows As Integer = mintMaxMRows * mtmpData.RowCount
-            Do While mgrd.RowCount > intRows
-                mgrd.Rows.RemoveAt(mgrd.RowCount - 1)
+            Do While mlstRows.Count > intRows
+                If mlstRows(mlstRows.Count - 1).Index >= 0 Then mgrd.Rows.Remove(mlstRows(mlstRows.Count - 1))
+                mlstRows.RemoveAt(mlstRows.Count - 1)
             Loop
-            Do While mgrd.RowCount < intRows
-                Dim intRow As Integer = mgrd.RowCount Mod mtmpData.RowCount
-                Dim row As DataGridViewRow = mgrd.Rows(mgrd.Rows.Add())
-                For Each cel As DataGridViewCell In row.Cells
-                    Dim def As CellTemplate = mtmpData.fncFind(cel.ColumnIndex, intRow)
+            Do While mlstRows.Count < intRows
+                Dim intRow As Integer = mlstRows.Count Mod mtmpData.RowCount
+                Dim row As New DataGridViewRow
+                row.CreateCells(mgrd)
+                For intC As Integer = 0 To row.Cells.Count - 1
+                    Dim cel As DataGridViewCell = row.Cells(intC)
+                    Dim def As CellTemplate = mtmpData.fncFind(intC, intRow)
                     cel.ReadOnly = (def Is Nothing OrElse Not def.Editable)
                     If def Is Nothing Then Continue For
                     If Not cel.ReadOnly Then cel.Style.BackColor = SystemColors.Window Else cel.Style.BackColor = Color.WhiteSmoke
@@ -199,7 +214,8 @@ Namespace GrapeCity.Win.ElTabelle
                     End If
                     If intRow > 0 AndAlso def.Caption <> "" Then cel.Value = def.Caption '固定文字
                 Next
-                row.Visible = (intRow = 0)      '2行目以降は SetRowHeight まで隠す
+                If intRow = 0 Then row = mgrd.Rows(mgrd.Rows.Add(row))   '2行目以降は SetRowHeight まで外しておく
+                mlstRows.Add(row)
             Loop
             mposLast = ActivePosition
             mblnBuild = False
@@ -229,7 +245,7 @@ Namespace GrapeCity.Win.ElTabelle
                     mgrd.EndEdit()
                     Return
                 End If
-            Loop Until mgrd.Rows(intR).Visible AndAlso Not mgrd(intC, intR).ReadOnly
+            Loop Until Not mgrd(intC, intR).ReadOnly
             mgrd.CurrentCell = mgrd(intC, intR)
         End Sub
 
