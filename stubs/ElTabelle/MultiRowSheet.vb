@@ -8,8 +8,8 @@ Namespace GrapeCity.Win.ElTabelle
 
     ''' <summary>
     ''' A sheet of records on a DataGridView. Each record takes as many grid rows as the template has
-    ''' (SK5015: row 0 the day, row 1 the total line); rows below the first are hidden until
-    ''' SetRowHeight gives them a height. Cells are addressed by record and key.
+    ''' (SK5015: row 0 the day, row 1 the total line); rows below the first are kept out of the grid
+    ''' until SetRowHeight gives them a height. Cells are addressed by record and key.
     ''' </summary>
     Public Class MultiRowSheet
         Inherits Control
