@@ -321,6 +321,7 @@ Public Class mFrmSK5015
         gFrmMs_Get.mcnnMate = gobjCommDB.mcnnMate           'KANRI
         'Ｆｍｉ処理
         gFrm集計明細.gcnnMate = gobjCommDB.mcnnMate
+        gFrm集計明細.gintKAISYA = CInt(gobjCommDB.Xml初期設定.Xml会社)
         'Ｆｍｉ処理
         gFrmプリント範囲.mcnnMate = gobjCommDB.mcnnMate
         '************************************************************************************
