@@ -192,7 +192,12 @@ Public Module ModSK5015_Main
         gdtbWork = New DataTable
         gdtbSname = New DataTable
 
-        Application.Run(New mFrmSK5015)
+        ' Mono ignores Close on a disabled form, so the hidden host runs enabled (it has no controls),
+        ' and its message loop is ended when it closes, as Mono misses that inside the range form's loop.
+        Dim frmMain As New mFrmSK5015
+        frmMain.Enabled = True
+        AddHandler frmMain.FormClosed, Sub() Application.ExitThread()
+        Application.Run(frmMain)
     End Sub
 
 End Module

@@ -116,20 +116,27 @@ Public NotInheritable Class ProgramDriver
         Return ctl.Controls.Cast(Of Control)().SelectMany(Function(c) {c}.Concat(AllControls(c)))
     End Function
 
+    ''' <summary>True once the program's thread has ended or it has no form left open.</summary>
     Public Function Ended(Optional intMs As Integer = Timeout) As Boolean
-        Return mThread.Join(intMs)
+        Dim dtEnd = Now.AddMilliseconds(intMs)
+        Do
+            If Not mThread.IsAlive OrElse Not OpenForms().Any() Then Return True
+            Thread.Sleep(100)
+        Loop While Now < dtEnd
+        Return False
     End Function
 
+    ''' <summary>Closes the topmost form until the program has ended, so the next test starts clean.</summary>
     Public Sub Dispose() Implements IDisposable.Dispose
-        If mThread IsNot Nothing AndAlso mThread.IsAlive Then
-            For Each frm In OpenForms()
-                Try
-                    frm.BeginInvoke(New Action(Sub() frm.Close()))
-                Catch ex As Exception
-                End Try
-            Next
-            mThread.Join(5000)
-        End If
+        Dim dtEnd = Now.AddMilliseconds(Timeout)
+        Do While mThread IsNot Nothing AndAlso mThread.IsAlive AndAlso Now < dtEnd
+            Dim frm = OpenForms().LastOrDefault(Function(f) f.Visible)
+            Try
+                If frm IsNot Nothing Then frm.BeginInvoke(New Action(Sub() frm.Close()))
+            Catch ex As Exception
+            End Try
+            mThread.Join(500)
+        Loop
     End Sub
 
     '---------------------------------------------------------------------

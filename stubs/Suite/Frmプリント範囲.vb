@@ -481,11 +481,13 @@ Namespace Frmプリント範囲
         Private Sub txt_Leave(sender As Object, e As EventArgs)
             If Not mblnBuild OrElse Me.IsDisposed Then Exit Sub
             Dim intKey As Integer = fnc項目Key(sender)
+            Dim strOld As String = If(mblnERR(intKey), mstrERR(intKey), Nothing)
+            '結果が変わったときだけ表示を変える (呼出元のメッセージを残す)
             If fnc項目チェック(intKey) Then
-                subERR_On設定()
+                If strOld IsNot Nothing Then subERR_On設定()
             Else
                 mblnERR_On = True
-                subメッセージ表示(mstrERR(intKey))
+                If mstrERR(intKey) <> strOld Then subメッセージ表示(mstrERR(intKey))
             End If
             RaiseEvent Frmプリント範囲_Lost(CInt(CType(sender, Control).Tag))
         End Sub
