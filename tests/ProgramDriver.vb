@@ -102,13 +102,12 @@ Public NotInheritable Class ProgramDriver
         Thread.Sleep(100)
     End Sub
 
-    ''' <summary>Answers the message box that is shown with the button whose text fits.</summary>
+    ''' <summary>Answers the message box that is shown with the button whose text fits; returns its caption.</summary>
     Public Function AnswerMessage(strButton As String) As String
         Dim frm = WaitForNamed("MessageBoxForm")
         Return Read(frm, Function()
-                             Dim strText = String.Join(" ", AllControls(frm).Where(Function(c) Not TypeOf c Is Button).Select(Function(c) c.Text))
                              AllControls(frm).OfType(Of Button)().First(Function(b) b.Text.Replace("&", "") = strButton).PerformClick()
-                             Return strText
+                             Return frm.Text
                          End Function)
     End Function
 
