@@ -7,7 +7,7 @@ Public Class mFrmRptPrint
     Private Const C_F終了 As Integer = 1
     Private Const C_F印刷 As Integer = 5
 
-    Private mrpt As RptSK5015_Out
+    Friend mrpt As RptSK5015_Out
 
     Private Sub mFrmRptPrint_Load(sender As Object, e As EventArgs) Handles MyBase.Load
         With CntHP

@@ -1158,6 +1158,7 @@ Public Class mFrmSK5015
     End Sub
 
     Public Sub gFrmプリント範囲_Rbn1Chg(ByVal e As Integer)
+        gintRbnFlag1 = e                  '帳票の選択表示
         Select Case e
             Case 1
             Case 2
@@ -1168,6 +1169,7 @@ Public Class mFrmSK5015
     End Sub
 
     Public Sub gFrmプリント範囲_Rbn2Chg(ByVal e As Integer)
+        gintRbnFlag2 = e                  '帳票の選択表示
         Select Case e
             Case 1
             Case 2

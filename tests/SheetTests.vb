@@ -15,7 +15,7 @@ Public Class SheetTests
     End Sub
 
     ''' <summary>Fills the file name of the save dialog that is shown and presses its save button.</summary>
-    Private Shared Sub AnswerSaveDialog(prg As ProgramDriver, strFile As String)
+    Public Shared Sub AnswerSaveDialog(prg As ProgramDriver, strFile As String)
         Dim frm = prg.WaitFor(Of Form)(Function(f) f.GetType().Name = "DialogForm")
         prg.Run(frm, Sub()
                          Dim ctls = ProgramDriver.AllControls(frm).ToList()

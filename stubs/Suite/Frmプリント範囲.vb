@@ -322,6 +322,8 @@ Namespace Frmプリント範囲
                         chk.Tag = New Integer() {intKind, intG, intN}
                         chk.SetBounds(intX, intY, 140, 28)
                         gbx.Controls.Add(chk)
+                        '選ばれている選択肢は呼出元へも知らせる
+                        If blnChk AndAlso intKind <> 1 Then chkBox_CheckedChanged(chk, EventArgs.Empty)
                     Next
                     Me.Controls.Add(gbx)
                 Next
