@@ -31,6 +31,18 @@ Public NotInheritable Class ProgramDriver
         End If
     End Sub
 
+    ''' <summary>The screen definition that the program writes with its defaults at its first start.</summary>
+    Public Shared Function DefaultDefinition() As String
+        PrepareIni()
+        Using prg As New ProgramDriver
+            prg.Start()
+            Dim frm = prg.WaitFor(Of Frmプリント範囲.mFrmプリント範囲)()
+            prg.Post(frm, Sub() frm.CntFP.cntFkey_Down_Chk(1))
+            prg.Ended()
+        End Using
+        Return ReadIni("SK5015_店日別売上表.xml")
+    End Function
+
     Public Shared Function ReadIni(strName As String) As String
         Return File.ReadAllText(Path.Combine(IniDir, strName), Text.Encoding.GetEncoding("Shift_JIS"))
     End Function

@@ -14,12 +14,7 @@ Public Class RangeTests
 
     <Fact>
     Public Sub CommandLine_WithNoNumber_PicksOption6OfTheShownGroup()
-        ProgramDriver.PrepareIni()
-        Using prg As New ProgramDriver
-            prg.Start()
-            EndProgram(prg, RangeForm(prg))
-        End Using
-        Dim strDef = ProgramDriver.ReadIni("SK5015_店日別売上表.xml").Replace("　Dummy,0,期間指定", "　Dummy,1,期間指定")
+        Dim strDef = ProgramDriver.DefaultDefinition().Replace("　Dummy,0,期間指定", "　Dummy,1,期間指定")
         ProgramDriver.PrepareIni(strDef)
         Using prg As New ProgramDriver
             prg.Start()
