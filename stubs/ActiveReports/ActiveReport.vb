@@ -29,15 +29,10 @@ Namespace DataDynamics.ActiveReports
         Public Sub LoadLayout(ByVal type As Type, ByVal resourceName As String)
             Using st As IO.Stream = type.Assembly.GetManifestResourceStream(resourceName)
                 If st Is Nothing Then Throw New ArgumentException("レイアウトのリソースがありません: " & resourceName)
-                LoadLayout(st)
+                Dim xd As New XmlDocument
+                xd.Load(st)
+                LayoutReader.subLoad(xd.DocumentElement, Me)
             End Using
-        End Sub
-
-        ''' <summary>レイアウト XML をストリームから読む。</summary>
-        Public Sub LoadLayout(ByVal stream As IO.Stream)
-            Dim xd As New XmlDocument
-            xd.Load(stream)
-            LayoutReader.subLoad(xd.DocumentElement, Me)
         End Sub
 
         ''' <summary>DataInitialize、FetchData を EOF まで起こし、頁を組んで Document に入れる。</summary>
@@ -223,11 +218,6 @@ Namespace DataDynamics.ActiveReports
             End Get
         End Property
 
-        Public ReadOnly Property Count As Integer
-            Get
-                Return mdic.Count
-            End Get
-        End Property
     End Class
 
     ''' <summary>レイアウト XML（ActiveReportsLayout）の読み込み。</summary>

@@ -21,7 +21,7 @@ Namespace Frm集計明細
         End Structure
 
         Public gcnnMate As OracleConnection
-        Public gintKAISYA As Integer = 1                '会社 (0 = 会社条件なし)、subPara_new では戻さない
+        Public gintKAISYA As Integer                    '会社 (呼出元が設定、subPara_new では戻さない)
 
         Public gintDataTableNo As Integer
         Public gintBaraType As Integer
@@ -185,11 +185,7 @@ Namespace Frm集計明細
 
         '会社・日付・店舗の条件 (売上・予算共通)
         Private Function fnc共通条件(ByVal cmd As OracleCommand, ByVal strTbl As String, ByVal strDate As String) As String
-            Dim strWhere As String = ""
-
-            If gintKAISYA <> 0 Then
-                strWhere = " AND " & strTbl & ".KAISYA = " & fncパラメタ(cmd, gintKAISYA)
-            End If
+            Dim strWhere As String = " AND " & strTbl & ".KAISYA = " & fncパラメタ(cmd, gintKAISYA)
             If gPara基本(1).blnWhereFlag Then
                 strWhere = strWhere & fnc範囲条件(cmd, strTbl & "." & strDate, gPara基本(1).lngFrom, gPara基本(1).lngTo)
             End If

@@ -11,13 +11,6 @@ Namespace Global.System.Data.OracleClient
         Implements IDisposable
         Friend mcnn As New MySqlConnection
 
-        Public Sub New()
-        End Sub
-
-        Public Sub New(ByVal strConnect As String)
-            ConnectionString = strConnect
-        End Sub
-
         Public Property ConnectionString As String
             Get
                 Return mcnn.ConnectionString
@@ -45,11 +38,7 @@ Namespace Global.System.Data.OracleClient
         End Sub
 
         Public Function BeginTransaction() As OracleTransaction
-            Return New OracleTransaction(Me, mcnn.BeginTransaction())
-        End Function
-
-        Public Function CreateCommand() As OracleCommand
-            Return New OracleCommand("", Me)
+            Return New OracleTransaction(mcnn.BeginTransaction())
         End Function
 
         Public Sub Dispose() Implements IDisposable.Dispose
@@ -60,18 +49,10 @@ Namespace Global.System.Data.OracleClient
     Public NotInheritable Class OracleTransaction
         Implements IDisposable
         Friend mtrn As MySqlTransaction
-        Private mcnnOwner As OracleConnection
 
-        Friend Sub New(ByVal cnn As OracleConnection, ByVal trn As MySqlTransaction)
-            mcnnOwner = cnn
+        Friend Sub New(ByVal trn As MySqlTransaction)
             mtrn = trn
         End Sub
-
-        Public ReadOnly Property Connection As OracleConnection
-            Get
-                Return mcnnOwner
-            End Get
-        End Property
 
         Public Sub Commit()
             mtrn.Commit()
@@ -91,10 +72,6 @@ Namespace Global.System.Data.OracleClient
 
         Public Sub AddWithValue(ByVal strName As String, ByVal objValue As Object)
             mlst.Add(New KeyValuePair(Of String, Object)(strName.TrimStart(":"c, "@"c), objValue))
-        End Sub
-
-        Public Sub Clear()
-            mlst.Clear()
         End Sub
     End Class
 

@@ -56,7 +56,7 @@ Namespace cntFkeyPanel
         Public mcntFPcolFColor(24) As Color
         Public mcntFPstrMsg As String = ""
         Public mcntFPintPbar(1) As Integer          '(0) 最大, (1) 現在
-        Public mbtnKey(24) As Button
+        Private mbtnKey(24) As Button
         Public mlblMsg As New Label
         Private mpbr As New ProgressBar
 
