@@ -104,4 +104,24 @@ Public Class FetchTests
             Assert.Equal(50000D, Cell(prg, frm2, 0, "日割＿実績"))
         End Using
     End Sub
+
+    <Fact>
+    Public Sub ClosingDay_MakesTheMonthRunFromTheDayAfterLastMonthsClose()
+        SeedMonth()
+        ProgramDriver.Sql("UPDATE SYSTM SET SIME = 20 WHERE KAISYA = 1")
+        ProgramDriver.PrepareIni()
+        Try
+            Using prg As New ProgramDriver
+                prg.Start()
+                Dim frm = RunMonth(prg, "1", "2026/11")
+                Assert.Equal(31, prg.Read(frm, Function() Sheet(frm).MaxMRows))
+                Assert.Equal("10/21", prg.Read(frm, Function() CStr(Sheet(frm)(0, "日付").Value)))
+                Assert.Equal("11/20", prg.Read(frm, Function() CStr(Sheet(frm)(30, "日付").Value)))
+                Assert.Equal(100000D, Cell(prg, frm, 11, "日割＿実績"))
+                Assert.Equal(150000D, Cell(prg, frm, 30, "合計＿日割＿実績"))
+            End Using
+        Finally
+            ProgramDriver.Sql("UPDATE SYSTM SET SIME = 0 WHERE KAISYA = 1")
+        End Try
+    End Sub
 End Class

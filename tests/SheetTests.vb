@@ -95,4 +95,47 @@ Public Class SheetTests
         Assert.Equal(4 + 30, strLines.Length)
         Assert.Contains("/tmp", ProgramDriver.ReadIni("初期設定.xml"))
     End Sub
+
+    <Fact>
+    Public Sub F12_No_StoresNothing()
+        FetchTests.SeedMonth()
+        ProgramDriver.PrepareIni()
+        Using prg As New ProgramDriver
+            prg.Start()
+            Dim frm = FetchTests.RunMonth(prg, "1", "2026/11")
+            EditCell(prg, frm, 1, 2, "150000")
+            prg.Post(frm, Sub() frm.CntFP.cntFkey_Down_Chk(12))
+            prg.AnswerMessage("No")
+            Threading.Thread.Sleep(1000)
+            Assert.Equal("予算は更新しませんでした。", prg.Read(frm, Function() frm.CntFP.mlblMsg.Text))
+        End Using
+        Using cnn As New MySqlConnector.MySqlConnection(ProgramDriver.ConnectionString)
+            cnn.Open()
+            Using cmd As New MySqlConnector.MySqlCommand("SELECT COUNT(*), SUM(URIAGE) FROM YOSAN", cnn)
+                Using rdr = cmd.ExecuteReader()
+                    rdr.Read()
+                    Assert.Equal(2L, rdr.GetInt64(0))
+                    Assert.Equal(180000D, rdr.GetDecimal(1))
+                End Using
+            End Using
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub F8_OnAnExistingFile_SaysSoAndLeavesIt()
+        FetchTests.SeedMonth()
+        ProgramDriver.PrepareIni()
+        Dim strFile = Path.Combine(Path.GetTempPath(), "sk5015_exists.csv")
+        File.WriteAllText(strFile, "old")
+        Using prg As New ProgramDriver
+            prg.Start()
+            Dim frm = FetchTests.RunMonth(prg, "1", "2026/11")
+            prg.Post(frm, Sub() frm.CntFP.cntFkey_Down_Chk(8))
+            AnswerSaveDialog(prg, strFile)
+            prg.AnswerMessage("No")
+            Threading.Thread.Sleep(500)
+        End Using
+        Assert.Equal("old", File.ReadAllText(strFile))
+    End Sub
 End Class
+
