@@ -71,12 +71,10 @@ Public Class SheetTests
         End Using
     End Sub
 
-    <Fact>
-    Public Sub F8_WritesTheMonthAsCsv()
+    ''' <summary>Fetches the seeded month, presses F8, names the file and answers No to the budget save.</summary>
+    Private Shared Sub WriteCsv(strFile As String)
         FetchTests.SeedMonth()
         ProgramDriver.PrepareIni()
-        Dim strFile = Path.Combine(Path.GetTempPath(), "sk5015_test.csv")
-        File.Delete(strFile)
         Using prg As New ProgramDriver
             prg.Start()
             Dim frm = FetchTests.RunMonth(prg, "1", "2026/11")
@@ -85,6 +83,13 @@ Public Class SheetTests
             prg.AnswerMessage("No")
             Threading.Thread.Sleep(500)
         End Using
+    End Sub
+
+    <Fact>
+    Public Sub F8_WritesTheMonthAsCsv()
+        Dim strFile = Path.Combine(Path.GetTempPath(), "sk5015_test.csv")
+        File.Delete(strFile)
+        WriteCsv(strFile)
 
         Dim strLines = File.ReadAllLines(strFile, Text.Encoding.GetEncoding("Shift_JIS"))
         Assert.Equal("店日別売上表(SK5015)", strLines(0))
@@ -123,18 +128,9 @@ Public Class SheetTests
 
     <Fact>
     Public Sub F8_OnAnExistingFile_SaysSoAndLeavesIt()
-        FetchTests.SeedMonth()
-        ProgramDriver.PrepareIni()
         Dim strFile = Path.Combine(Path.GetTempPath(), "sk5015_exists.csv")
         File.WriteAllText(strFile, "old")
-        Using prg As New ProgramDriver
-            prg.Start()
-            Dim frm = FetchTests.RunMonth(prg, "1", "2026/11")
-            prg.Post(frm, Sub() frm.CntFP.cntFkey_Down_Chk(8))
-            AnswerSaveDialog(prg, strFile)
-            prg.AnswerMessage("No")
-            Threading.Thread.Sleep(500)
-        End Using
+        WriteCsv(strFile)
         Assert.Equal("old", File.ReadAllText(strFile))
     End Sub
 End Class
