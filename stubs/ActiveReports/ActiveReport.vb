@@ -195,7 +195,6 @@ Namespace DataDynamics.ActiveReports
 
     ''' <summary>フィールド 1 つ（Value に明細の値を入れる）。</summary>
     Public Class Field
-        Public Property Name As String
         Public Property Value As Object
     End Class
 
@@ -203,7 +202,7 @@ Namespace DataDynamics.ActiveReports
         Private mdic As New Dictionary(Of String, Field)(StringComparer.OrdinalIgnoreCase)
 
         Public Function Add(ByVal name As String) As Field
-            If Not mdic.ContainsKey(name) Then mdic.Add(name, New Field With {.Name = name})
+            If Not mdic.ContainsKey(name) Then mdic.Add(name, New Field)
             Return mdic(name)
         End Function
 
@@ -297,7 +296,6 @@ Namespace DataDynamics.ActiveReports
                 Case "Line" : c = New Line
                 Case Else : Throw New FormatException("コントロールの種類が不明: " & fncA(ce, "Type"))
             End Select
-            c.Name = fncA(ce, "Name")
             c.Left = fncN(ce, "Left") : c.Top = fncN(ce, "Top")
             c.Width = fncN(ce, "Width") : c.Height = fncN(ce, "Height")
             c.Visible = fncB(ce, "Visible", True)

@@ -10,7 +10,6 @@ Namespace DataDynamics.ActiveReports
 
     ''' <summary>帳票コントロールの基底。位置と大きさはインチ（セクション左上から）。</summary>
     Public MustInherit Class ReportControl
-        Public Property Name As String = ""
         Public Property Left As Single
         Public Property Top As Single
         Public Property Width As Single

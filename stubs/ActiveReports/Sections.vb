@@ -29,9 +29,8 @@ Namespace DataDynamics.ActiveReports
     End Class
     Public Class Detail
         Inherits Section
-        Public ReadOnly Property Bookmarks As New List(Of String)
+        '目次: このビューアーには目次がないので何もしない
         Public Sub AddBookmark(ByVal text As String)
-            Bookmarks.Add(text)
         End Sub
     End Class
     Public Class GroupFooter
@@ -47,14 +46,6 @@ Namespace DataDynamics.ActiveReports
     ''' <summary>コントロール一覧（レイアウトの並び順＝添字）。</summary>
     Public Class ControlCollection
         Inherits System.Collections.ObjectModel.Collection(Of ReportControl)
-        Default Public Overloads ReadOnly Property Item(ByVal name As String) As ReportControl
-            Get
-                For Each c As ReportControl In Me
-                    If String.Equals(c.Name, name, StringComparison.OrdinalIgnoreCase) Then Return c
-                Next
-                Return Nothing
-            End Get
-        End Property
     End Class
 
     ''' <summary>セクション一覧（名前でも添字でも引ける）。</summary>

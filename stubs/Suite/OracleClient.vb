@@ -8,7 +8,6 @@ Imports MySqlConnector
 Namespace Global.System.Data.OracleClient
 
     Public NotInheritable Class OracleConnection
-        Implements IDisposable
         Friend mcnn As New MySqlConnection
 
         Public Property ConnectionString As String
@@ -40,14 +39,9 @@ Namespace Global.System.Data.OracleClient
         Public Function BeginTransaction() As OracleTransaction
             Return New OracleTransaction(mcnn.BeginTransaction())
         End Function
-
-        Public Sub Dispose() Implements IDisposable.Dispose
-            mcnn.Dispose()
-        End Sub
     End Class
 
     Public NotInheritable Class OracleTransaction
-        Implements IDisposable
         Friend mtrn As MySqlTransaction
 
         Friend Sub New(ByVal trn As MySqlTransaction)
@@ -61,10 +55,6 @@ Namespace Global.System.Data.OracleClient
         Public Sub Rollback()
             mtrn.Rollback()
         End Sub
-
-        Public Sub Dispose() Implements IDisposable.Dispose
-            mtrn.Dispose()
-        End Sub
     End Class
 
     Public NotInheritable Class OracleParameterCollection
@@ -76,7 +66,6 @@ Namespace Global.System.Data.OracleClient
     End Class
 
     Public NotInheritable Class OracleCommand
-        Implements IDisposable
         Public Property CommandText As String = ""
         Public Property Connection As OracleConnection
         Public Property Transaction As OracleTransaction
@@ -120,9 +109,6 @@ Namespace Global.System.Data.OracleClient
                 Return cmd.ExecuteScalar()
             End Using
         End Function
-
-        Public Sub Dispose() Implements IDisposable.Dispose
-        End Sub
     End Class
 
     ''' <summary>The reader hands every call on to MySqlConnector's reader, so DataTable.Load works on it.</summary>

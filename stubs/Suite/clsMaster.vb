@@ -1,5 +1,6 @@
 ' Stand-in for the suite's master classes (system, name, store … masters): each is handed the
-' shared connection and clsCommDB; the system master reads SYSTM and the name master SNAME.
+' shared connection and clsCommDB; the system master reads SYSTM and the name master SNAME; and the
+' master search form FrmMs_Get, which is only handed the connection.
 Imports System.Data.OracleClient
 
 Namespace clsMaster

@@ -1,6 +1,7 @@
 ' Stand-ins for the suite's screen panels: the header panel (title, system name, version, store,
 ' terminal, operator, printer) and the function-key panel (24 keys in two rows, message line and
-' progress bar) that every screen of the suite shows.
+' progress bar) that every screen of the suite shows, and the suite's numeric entry box NnsTextBox
+' (a TextBox with the bounds the range form checks).
 Namespace cntHaedPanel
     Public Class cntHeadPanel
         Inherits UserControl
