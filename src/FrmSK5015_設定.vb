@@ -52,10 +52,10 @@ Public Class FrmSK5015_設定
     Private Sub CntFP_cntFkey_Down(ByVal e As Integer) Handles CntFP.cntFkey_Down
         Select Case e
             Case C_F終了
-                Me.Close()
+                Me.DialogResult = DialogResult.Cancel   '閉じる (Close は呼出元がアクティブだと Mono で効かない)
             Case C_F登録
                 sub登録処理()
-                Me.Close()
+                Me.DialogResult = DialogResult.OK
         End Select
     End Sub
 

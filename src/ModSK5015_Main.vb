@@ -197,6 +197,12 @@ Public Module ModSK5015_Main
         Dim frmMain As New mFrmSK5015
         frmMain.Enabled = True
         AddHandler frmMain.FormClosed, Sub() Application.ExitThread()
+        ' When the calling form keeps the X focus while a dialog is shown, Mono leaves the keys with no
+        ' control once the dialog has closed: the active form's control takes the focus back.
+        AddHandler Application.Idle, Sub()
+                                         Dim frm As Form = Form.ActiveForm
+                                         If frm IsNot Nothing AndAlso frm.Enabled AndAlso Not frm.ContainsFocus AndAlso frm.ActiveControl IsNot Nothing Then frm.ActiveControl.Focus()
+                                     End Sub
         Application.Run(frmMain)
     End Sub
 

@@ -51,11 +51,11 @@ Public Class mFrmRptPrint
                 Viewer1.Document = mrpt.Document
             Case 2  '即印刷
                 sub印刷()
-                Me.Close()
+                Me.DialogResult = DialogResult.OK   '閉じる (Close は呼出元がアクティブだと Mono で効かない)
             Case 3  'ＰＤＦ
                 Dim objPdf As New DataDynamics.ActiveReports.Export.Pdf.PdfExport
                 objPdf.Export(mrpt.Document, gobjCommDB.mstrCSV_Write_File_Name)
-                Me.Close()
+                Me.DialogResult = DialogResult.OK
         End Select
     End Sub
 
@@ -76,7 +76,7 @@ Public Class mFrmRptPrint
     Private Sub CntFP_cntFkey_Down(ByVal e As Integer) Handles CntFP.cntFkey_Down
         Select Case e
             Case C_F終了
-                Me.Close()
+                Me.DialogResult = DialogResult.Cancel
             Case C_F印刷
                 sub印刷()
         End Select

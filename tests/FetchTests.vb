@@ -26,15 +26,18 @@ Public Class FetchTests
         ProgramDriver.Sql(strKyaku, 2, 20261101, 1, 500)
     End Sub
 
-    ''' <summary>Types the store and month on the range form and presses F12; returns the sheet.</summary>
+    ''' <summary>Types the store and month on the range form and presses F12 with the focus held there; returns the sheet, which then has the focus.</summary>
     Public Shared Function RunMonth(prg As ProgramDriver, strTenpo As String, strMonth As String) As mFrmSK5015_店日別売上表
         Dim frm = prg.WaitFor(Of Frmプリント範囲.mFrmプリント範囲)()
         prg.Run(frm, Sub()
                          frm.txt店舗From.Text = strTenpo
                          frm.txt年月From.Text = strMonth
                      End Sub)
+        prg.HoldFocus(frm)
         prg.Post(frm, Sub() frm.CntFP.cntFkey_Down_Chk(12))
-        Return prg.WaitFor(Of mFrmSK5015_店日別売上表)()
+        Dim frmSheet = prg.WaitFor(Of mFrmSK5015_店日別売上表)()
+        prg.HoldFocus(frmSheet)
+        Return frmSheet
     End Function
 
     Public Shared Function Sheet(frm As Form) As MultiRowSheet

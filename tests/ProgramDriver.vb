@@ -48,6 +48,8 @@ Public NotInheritable Class ProgramDriver
     End Function
 
     Public Sub Start()
+        'no X input method, as in the program's own process (Mono's lookup of keys through one can crash the test host)
+        Environment.SetEnvironmentVariable("MONO_WINFORMS_XIM_STYLE", "disabled")
         mThread = New Thread(Sub()
                                  Try
                                      SK5015.ModSK5015_Main.Main()
@@ -107,6 +109,61 @@ Public NotInheritable Class ProgramDriver
     Public Function Read(Of T)(ctl As Control, fnc As Func(Of T)) As T
         Return CType(ctl.Invoke(fnc), T)
     End Function
+
+    <Runtime.InteropServices.DllImport("libX11.so.6")>
+    Private Shared Function XOpenDisplay(strName As IntPtr) As IntPtr
+    End Function
+    <Runtime.InteropServices.DllImport("libX11.so.6")>
+    Private Shared Function XSetInputFocus(dpy As IntPtr, wnd As IntPtr, intRevert As Integer, lngTime As IntPtr) As Integer
+    End Function
+    <Runtime.InteropServices.DllImport("libX11.so.6")>
+    Private Shared Function XKeysymToKeycode(dpy As IntPtr, lngKeysym As IntPtr) As Byte
+    End Function
+    <Runtime.InteropServices.DllImport("libXtst.so.6")>
+    Private Shared Function XTestFakeKeyEvent(dpy As IntPtr, intKeycode As Integer, intPress As Integer, lngDelay As IntPtr) As Integer
+    End Function
+    <Runtime.InteropServices.DllImport("libX11.so.6")>
+    Private Shared Function XFlush(dpy As IntPtr) As Integer
+    End Function
+    Private Shared mDisplay As IntPtr
+
+    ''' <summary>Xlib is called on the program's thread, never beside it; the connection is the test's own.</summary>
+    Private Sub XCall(frm As Form, act As Action)
+        Run(frm, Sub()
+                     If mDisplay = IntPtr.Zero Then mDisplay = XOpenDisplay(IntPtr.Zero)
+                     act()
+                     XFlush(mDisplay)
+                 End Sub)
+    End Sub
+
+    ''' <summary>
+    ''' Gives the form the X keyboard focus and waits until it is the active form. With no window
+    ''' manager the focus then stays on it while dialogs are shown, as a window manager may leave it.
+    ''' </summary>
+    Public Sub HoldFocus(frm As Form)
+        XCall(frm, Sub() XSetInputFocus(mDisplay, frm.Handle, 2, IntPtr.Zero))
+        Until(frm, Function() Form.ActiveForm Is frm)
+    End Sub
+
+    ''' <summary>Waits until the condition, read on the form's thread, holds.</summary>
+    Public Sub Until(frm As Form, fnc As Func(Of Boolean))
+        Dim dtEnd = Now.AddMilliseconds(Timeout)
+        Do Until Read(frm, fnc)
+            If Now > dtEnd Then Throw New TimeoutException("waited in vain on " & frm.Name)
+            Thread.Sleep(50)
+        Loop
+    End Sub
+
+    ''' <summary>Presses keys (X keysyms) on the X server, as a user does: they go where the program has its focus.</summary>
+    Public Sub PressKeys(frm As Form, ParamArray intKeysyms() As Integer)
+        XCall(frm, Sub()
+                       For Each intKeysym In intKeysyms
+                           Dim intCode = XKeysymToKeycode(mDisplay, New IntPtr(intKeysym))
+                           XTestFakeKeyEvent(mDisplay, intCode, 1, IntPtr.Zero)
+                           XTestFakeKeyEvent(mDisplay, intCode, 0, IntPtr.Zero)
+                       Next
+                   End Sub)
+    End Sub
 
     ''' <summary>For an action that opens a modal dialog: it returns at once.</summary>
     Public Sub Post(ctl As Control, act As Action)

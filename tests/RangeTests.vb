@@ -72,6 +72,7 @@ Public Class RangeTests
         Using prg As New ProgramDriver
             prg.Start()
             Dim frm = RangeForm(prg)
+            prg.HoldFocus(frm)
             prg.Post(frm, Sub() frm.CntFP.cntFkey_Down_Chk(17))
             Dim dlg = prg.WaitFor(Of FrmSK5015_設定)()
             prg.Post(dlg, Sub()
@@ -79,6 +80,7 @@ Public Class RangeTests
                               dlg.CntFP.cntFkey_Down_Chk(12)
                           End Sub)
             Threading.Thread.Sleep(500)
+            Assert.False(prg.Read(frm, Function() dlg.Visible), "the settings form stayed open")
             Assert.Equal("SK5015-PDF", ModSK5015_Main.gstrPrinterNm)
             EndProgram(prg, frm)
         End Using

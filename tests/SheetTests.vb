@@ -56,9 +56,15 @@ Public Class SheetTests
             prg.Start()
             Dim frm = FetchTests.RunMonth(prg, "1", "2026/11")
             EditCell(prg, frm, 1, 2, "150000")
-            EditCell(prg, frm, 2, 17, "7")
-            prg.Post(frm, Sub() frm.CntFP.cntFkey_Down_Chk(12))
+            'a target typed into the cell's editor, and the F12 key pressed while it is still edited
+            Dim dgv = ProgramDriver.AllControls(frm).OfType(Of DataGridView)().Single()
+            prg.Run(frm, Sub() dgv.CurrentCell = dgv(17, 2))
+            prg.Until(frm, Function() dgv.EditingControl IsNot Nothing AndAlso dgv.EditingControl.Focused)
+            prg.PressKeys(frm, &H37)               '7
+            prg.Until(frm, Function() dgv.EditingControl.Text = "7")
+            prg.PressKeys(frm, &HFFC9)             'F12
             Assert.Equal("確認", prg.AnswerMessage("Yes"))
+            Assert.Equal(12D, FetchTests.Cell(prg, frm, 29, "合計＿顧客ｶｰﾄﾞ獲得件数＿目標"))
             Threading.Thread.Sleep(1500)
             Assert.Equal("予算を更新しました。", prg.Read(frm, Function() frm.CntFP.mlblMsg.Text))
 
@@ -109,10 +115,13 @@ Public Class SheetTests
             prg.Start()
             Dim frm = FetchTests.RunMonth(prg, "1", "2026/11")
             EditCell(prg, frm, 1, 2, "150000")
-            prg.Post(frm, Sub() frm.CntFP.cntFkey_Down_Chk(12))
+            prg.PressKeys(frm, &HFFC9)         'F12
             prg.AnswerMessage("No")
             Threading.Thread.Sleep(1000)
             Assert.Equal("予算は更新しませんでした。", prg.Read(frm, Function() frm.CntFP.mlblMsg.Text))
+            'the keys reach the sheet again once the message box has closed
+            prg.PressKeys(frm, &HFFC9)
+            prg.AnswerMessage("No")
         End Using
         Using cnn As New MySqlConnector.MySqlConnection(ProgramDriver.ConnectionString)
             cnn.Open()

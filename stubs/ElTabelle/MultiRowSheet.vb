@@ -255,6 +255,10 @@ Namespace GrapeCity.Win.ElTabelle
             Dim posLeft As MPosition = mposLast
             mposLast = ActivePosition
             If posLeft Is Nothing OrElse mposLast Is Nothing Then Return  '隠す・作り直しで外れたときは出さない
+            subLeaveCell(posLeft)
+        End Sub
+
+        Private Sub subLeaveCell(ByVal posLeft As MPosition)
             mposLeave = posLeft
             Try
                 RaiseEvent LeaveCell(Me, New MLeaveCellEventArgs)
@@ -262,6 +266,13 @@ Namespace GrapeCity.Win.ElTabelle
                 mposLeave = Nothing
             End Try
         End Sub
+
+        '編集中のファンクションキー: セルを離れて (値を確定して LeaveCell) から、フォームの KeyPreview へ渡す
+        Friend Function fncFkeyPreview(ByRef m As Message) As Boolean
+            mgrd.EndEdit()
+            subLeaveCell(ActivePosition)
+            Return MyBase.ProcessKeyPreview(m)
+        End Function
 
         Private Sub mgrd_EditingControlShowing(ByVal sender As Object, ByVal e As DataGridViewEditingControlShowingEventArgs) Handles mgrd.EditingControlShowing
             Dim txt As TextBox = TryCast(e.Control, TextBox)
@@ -339,6 +350,13 @@ Namespace GrapeCity.Win.ElTabelle
             Protected Overrides Function ProcessDialogKey(ByVal keyData As Keys) As Boolean
                 If msht.fncShortcut(keyData) Then Return True
                 Return MyBase.ProcessDialogKey(keyData)
+            End Function
+
+            'Mono の DataGridView は編集中のセルのキーをフォームの KeyPreview へ渡さない: ファンクションキーはシートから渡す
+            Protected Overrides Function ProcessKeyPreview(ByRef m As Message) As Boolean
+                Dim keyCode As Keys = CType(m.WParam.ToInt32(), Keys) And Keys.KeyCode
+                If m.Msg = &H100 AndAlso IsCurrentCellInEditMode AndAlso keyCode >= Keys.F1 AndAlso keyCode <= Keys.F24 Then Return msht.fncFkeyPreview(m)
+                Return MyBase.ProcessKeyPreview(m)
             End Function
 
             Protected Overrides Function ProcessDataGridViewKey(ByVal e As KeyEventArgs) As Boolean

@@ -123,7 +123,7 @@ Namespace Frm集計明細
             Catch ex As Exception
                 MsgBox("集計できませんでした。" & vbCrLf & ex.Message)
             End Try
-            Me.Close()
+            Me.DialogResult = DialogResult.OK   'Close は他のフォームがアクティブだと Mono で効かない
         End Sub
 
         '売上明細と日別予算を日付ごとに集計
