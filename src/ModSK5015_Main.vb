@@ -156,6 +156,9 @@ Public Module ModSK5015_Main
 
     ''' <summary>共有オブジェクトを作り、ホーム画面を動かす</summary>
     Public Sub Main()
+        ' The sheet's screen capture sends keys with SendKeys, and Mono's lookup of such keys through an X
+        ' input method can crash (Xutf8LookupString). No field of the program needs an input method.
+        Environment.SetEnvironmentVariable("MONO_WINFORMS_XIM_STYLE", "disabled")
         gobjCommDB = New clsCommDB.mclsCommDB
         mcnnMate = New OracleClient.OracleConnection
         gobjTenpo = New clsMaster.mclsMaster

@@ -48,8 +48,6 @@ Public NotInheritable Class ProgramDriver
     End Function
 
     Public Sub Start()
-        'no X input method, as in the program's own process (Mono's lookup of keys through one can crash the test host)
-        Environment.SetEnvironmentVariable("MONO_WINFORMS_XIM_STYLE", "disabled")
         mThread = New Thread(Sub()
                                  Try
                                      SK5015.ModSK5015_Main.Main()
