@@ -1051,10 +1051,10 @@ Public Class RptSK5015_Out
                             row("TOFLAG") = .gudt項目Data(intscl).mintToTxtFlag
                             dtbTitle.Rows.Add(row)
                         End If
-                        ' A flag of 10 prints the fixed text 自由選択 with no To part. Only the store,
-                        ' department, supplier, maker and season items have this branch, so flag
-                        ' 10 on any other item adds no row.
-                        If .gudt項目Data(intscl).mintFlag = 10 Or .gudt項目Data(intscl).mintFlag = 10 Then
+                        ' A flag of 10 or 11 prints the fixed text 自由選択 with no To part. Only the
+                        ' store, department, supplier, maker and season items have this branch, so
+                        ' these flags on any other item add no row.
+                        If .gudt項目Data(intscl).mintFlag = 10 Or .gudt項目Data(intscl).mintFlag = 11 Then
                             intJ = intJ + 1
                             row = dtbTitle.NewRow
                             row("POSY") = .gudt項目Data(intscl).mintPosY
@@ -1123,7 +1123,7 @@ Public Class RptSK5015_Out
                             row("TOFLAG") = .gudt項目Data(intscl).mintToTxtFlag
                             dtbTitle.Rows.Add(row)
                         End If
-                        If .gudt項目Data(intscl).mintFlag = 10 Or .gudt項目Data(intscl).mintFlag = 10 Then
+                        If .gudt項目Data(intscl).mintFlag = 10 Or .gudt項目Data(intscl).mintFlag = 11 Then
                             intJ = intJ + 1
                             row = dtbTitle.NewRow
                             row("POSY") = .gudt項目Data(intscl).mintPosY
@@ -1145,7 +1145,7 @@ Public Class RptSK5015_Out
                             row("TOFLAG") = .gudt項目Data(intscl).mintToTxtFlag
                             dtbTitle.Rows.Add(row)
                         End If
-                        If .gudt項目Data(intscl).mintFlag = 10 Or .gudt項目Data(intscl).mintFlag = 10 Then
+                        If .gudt項目Data(intscl).mintFlag = 10 Or .gudt項目Data(intscl).mintFlag = 11 Then
                             intJ = intJ + 1
                             row = dtbTitle.NewRow
                             row("POSY") = .gudt項目Data(intscl).mintPosY
@@ -1167,7 +1167,7 @@ Public Class RptSK5015_Out
                             row("TOFLAG") = .gudt項目Data(intscl).mintToTxtFlag
                             dtbTitle.Rows.Add(row)
                         End If
-                        If .gudt項目Data(intscl).mintFlag = 10 Or .gudt項目Data(intscl).mintFlag = 10 Then
+                        If .gudt項目Data(intscl).mintFlag = 10 Or .gudt項目Data(intscl).mintFlag = 11 Then
                             intJ = intJ + 1
                             row = dtbTitle.NewRow
                             row("POSY") = .gudt項目Data(intscl).mintPosY
@@ -1307,7 +1307,7 @@ Public Class RptSK5015_Out
                             row("TOFLAG") = .gudt項目Data(intscl).mintToTxtFlag
                             dtbTitle.Rows.Add(row)
                         End If
-                        If .gudt項目Data(intscl).mintFlag = 10 Or .gudt項目Data(intscl).mintFlag = 10 Then
+                        If .gudt項目Data(intscl).mintFlag = 10 Or .gudt項目Data(intscl).mintFlag = 11 Then
                             intJ = intJ + 1
                             row = dtbTitle.NewRow
                             row("POSY") = .gudt項目Data(intscl).mintPosY

@@ -246,6 +246,7 @@ Public Class mFrmSK5015_店日別売上表
                 subScreenImage_Get()
                 gintPrintType = 1   '印刷・即印刷
                 frmWK.ShowDialog()
+                frmWK.Dispose()
                 frmWK = Nothing
                 ' Every print, quick print, PDF and CSV action ends with the budget save,
                 ' including its Yes/No prompt.
@@ -256,6 +257,7 @@ Public Class mFrmSK5015_店日別売上表
                 subScreenImage_Get()
                 gintPrintType = 2   '印刷・即印刷
                 frmWK.ShowDialog()
+                frmWK.Dispose()
                 frmWK = Nothing
                 sub更新処理()
             Case C_FＰＤＦ
@@ -274,6 +276,7 @@ Public Class mFrmSK5015_店日別売上表
                 If intリターン = 0 Then
                     gintPrintType = 3   'ＰＤＦ
                     frmWK.ShowDialog()
+                    frmWK.Dispose()
                     frmWK = Nothing
                 End If
                 sub更新処理()

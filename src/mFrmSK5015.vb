@@ -1516,6 +1516,7 @@ Public Class mFrmSK5015
             Case C_F設定
                 frm設定 = New FrmSK5015_設定                '設定画面を開く
                 frm設定.ShowDialog()
+                frm設定.Dispose()
                 frm設定 = Nothing
                 frm集計.CntFP.cntsubFP_Disp(C_F終了)                '画面表示の戻す
 
@@ -1526,6 +1527,7 @@ Public Class mFrmSK5015
                     If mdecRec_Cnt > 0 Then
                         '実行ボタンを押されたときのみ
                         frmRpt.ShowDialog()
+                        frmRpt.Dispose()
                         frmRpt = Nothing
                     End If
                 End If
@@ -1678,6 +1680,7 @@ Public Class mFrmSK5015
 
         Catch ex As Exception
             '通信エラー
+            If dataReader IsNot Nothing Then dataReader.Close()
             Call gobjCommDB.psbログ出力ERR("," & gstrPGMID, mstrSQL, Nothing)
             ' On any exception the SQL is logged and -1 is returned.
             mintRowCo = 0               '件数取得
@@ -1871,7 +1874,7 @@ Public Class mFrmSK5015
                 End If
             End If
         End If
-        If gudt項目Data(C_仕入先).mintFlag = 1 Then
+        If gudt項目Data(C_仕入先).mintFlag <> 0 Then
             If (gudt項目Data(C_仕入先).mintFlag = 10 Or _
                 gudt項目Data(C_仕入先).mintFlag = 11) Then
                 'リストから選択
@@ -1885,7 +1888,7 @@ Public Class mFrmSK5015
                 End If
             End If
         End If
-        If gudt項目Data(C_メーカー).mintFlag = 1 Then
+        If gudt項目Data(C_メーカー).mintFlag <> 0 Then
             If (gudt項目Data(C_メーカー).mintFlag = 10 Or _
                 gudt項目Data(C_メーカー).mintFlag = 11) Then
                 'リストから選択
@@ -1939,7 +1942,7 @@ Public Class mFrmSK5015
 
         '委託対象(Add 2007/04/20)
         If gudt項目Data(C_委託).mintFlag = 1 Then
-            If CLng(gFrmプリント範囲.txt委託From.Text) = 0 And CLng(gFrmプリント範囲.txt委託To.Text) = 999999999 Then
+            If CLng(gFrmプリント範囲.txt委託From.Text) = 0 And CLng(gFrmプリント範囲.txt委託To.Text) >= 9 Then
             Else
                 frmW.gPara基本(19).blnWhereFlag = True
                 frmW.gPara基本(19).lngFrom = CLng(gFrmプリント範囲.txt委託From.Text)
@@ -2001,7 +2004,7 @@ Public Class mFrmSK5015
             End If
         End If
 
-        If gudt項目Data(C_季節).mintFlag = 1 Then
+        If gudt項目Data(C_季節).mintFlag <> 0 Then
             If (gudt項目Data(C_季節).mintFlag = 10 Or _
                 gudt項目Data(C_季節).mintFlag = 11) Then
                 'リストから選択
