@@ -131,11 +131,7 @@ Public Class mFrmSK5015
     Private Const C_年月日４ As Integer = 23
 
     ''' <summary>
-    ''' From-field numbers are 2n-1 and pair with the To-field numbers below, which are 2n. Several
-    ''' of these values are also used as plain numbers. C_クラスT to C_レジT are field positions 24 to 30
-    ''' in the checkbox and radio parsers. C_委託T to C_レジF are the gPara基本 slots for 品番, カラー, サイズ and
-    ''' 季節. C_レジT is a gPara取得 slot, C_季節F a message number, and C_クラスT the bound of the Fkey loop.
-    ''' Changing one of these values shifts all of those uses.
+    ''' From-field numbers are 2n-1 and pair with the To-field numbers below, which are 2n.
     ''' </summary>
     Private Const C_店舗F As Integer = 1
     Private Const C_年月F As Integer = 3
@@ -205,10 +201,7 @@ Public Class mFrmSK5015
     Private Const C_ヘッダー3 As Integer = 3
     Private Const C_ヘッダー4 As Integer = 4
 
-    ''' <summary>
-    ''' These also serve as the plain indexes 0 and 1 for progress-bar slots, command field 0 and
-    ''' the aggregation unit.
-    ''' </summary>
+    '集計単位
     Private Const C_基本 As Integer = 0
     Private Const C_バラ As Integer = 1
 
@@ -547,9 +540,9 @@ Public Class mFrmSK5015
             .CntFP.mcntFPcolFColor(C_F設定) = Color.Black
 
 
-            ' This copies the enable flags for slots 1 to 24 (C_クラスT). That range covers every
-            ' function-key constant, the highest being C_F設定 (17).
-            For intCnt = 1 To C_クラスT
+            ' This copies the enable flags for slots 1 to 24, which cover every function-key
+            ' constant, the highest being C_F設定 (17).
+            For intCnt = 1 To 24
                 .Fkey(intCnt) = .CntFP.mcntFPintF_FUNC(intCnt)
             Next
 
@@ -596,15 +589,15 @@ Public Class mFrmSK5015
             If .gudtラジオボックス項目Data(C_ラジオ2).mintFlag = 1 Then
                 ' In VB, comparing a String with Nothing is also True for an empty string, so ""
                 ' counts as no input.
-                If gudtCommandData(C_ラジオ1).mstrConnand = Nothing Then                          '入力なし
+                If gudtCommandData(1).mstrConnand = Nothing Then                          '入力なし
                     .gudtラジオボックス項目Data(C_ラジオ2).mblnchkNm6_Chk = True
                 Else
                     ' IsNumeric accepts decimals and CInt then rounds, so 2.6 selects option 3.
-                    If IsNumeric(gudtCommandData(C_ラジオ1).mstrConnand) Then                      '数字チェック(True=数字)
-                        If CInt(gudtCommandData(C_ラジオ1).mstrConnand) = 0 Then                   '入力なし（０）
+                    If IsNumeric(gudtCommandData(1).mstrConnand) Then                      '数字チェック(True=数字)
+                        If CInt(gudtCommandData(1).mstrConnand) = 0 Then                   '入力なし（０）
                             .gudtラジオボックス項目Data(C_ラジオ2).mblnchkNm6_Chk = True
                         Else
-                            Select Case CInt(gudtCommandData(C_ラジオ1).mstrConnand)
+                            Select Case CInt(gudtCommandData(1).mstrConnand)
                                 Case 1
                                     .gudtラジオボックス項目Data(C_ラジオ2).mblnchkNm1_Chk = True
                                 Case 2
@@ -890,12 +883,12 @@ Public Class mFrmSK5015
     Private Sub subＣｏｍｍａｎｄ項目定義変換処理(ByVal strData() As String)
         Dim intCnt As Integer
 
-        For intCnt = C_基本 To strData.GetUpperBound(0)
+        For intCnt = 0 To strData.GetUpperBound(0)
             Select Case intCnt
                 Case 0
-                    gudtCommandData(C_ラジオ1).mstrConnand = strData(C_基本)
+                    gudtCommandData(1).mstrConnand = strData(0)
                 Case 1
-                    gudtCommandData(C_ラジオ2).mstrConnand = strData(C_チェック1)
+                    gudtCommandData(2).mstrConnand = strData(1)
                 Case 2
                     gudtCommandData(3).mstrConnand = strData(2)
                 Case 3
@@ -976,15 +969,14 @@ Public Class mFrmSK5015
             .mintchkNm4_Y = CInt(strData(21))           '　　Ｄチェックボックス名称・表示位置（Ｙ座標）
             .mstrchkNm4 = strData(22)	                '　　Ｄチェックボックス名称
             .mblnchkNm5Flag = CBool(strData(23))        '　Ｅチェックボックス名称・表示フラグ
-            ' Positions 24 to 30 are addressed through C_クラスT to C_レジT, whose values equal those
-            ' positions. The record must have at least 31 comma fields.
-            .mintchkNm5_X = CInt(strData(C_クラスT))    '　　Ｅチェックボックス名称・表示位置（Ｘ座標）
-            .mintchkNm5_Y = CInt(strData(C_委託F))      '　　Ｅチェックボックス名称・表示位置（Ｙ座標）
-            .mstrchkNm5 = strData(C_委託T)              '　　Ｅチェックボックス名称
-            .mblnchkNm6Flag = CBool(strData(C_レポートF))     	'　Ｆチェックボックス名称・表示フラグ
-            .mintchkNm6_X = CInt(strData(C_レポートT))  '　　Ｆチェックボックス名称・表示位置（Ｘ座標）
-            .mintchkNm6_Y = CInt(strData(C_レジF))      '　　Ｆチェックボックス名称・表示位置（Ｙ座標）
-            .mstrchkNm6 = strData(C_レジT)              '　　Ｆチェックボックス名称
+            ' The record must have at least 31 comma fields.
+            .mintchkNm5_X = CInt(strData(24))    '　　Ｅチェックボックス名称・表示位置（Ｘ座標）
+            .mintchkNm5_Y = CInt(strData(25))      '　　Ｅチェックボックス名称・表示位置（Ｙ座標）
+            .mstrchkNm5 = strData(26)              '　　Ｅチェックボックス名称
+            .mblnchkNm6Flag = CBool(strData(27))     	'　Ｆチェックボックス名称・表示フラグ
+            .mintchkNm6_X = CInt(strData(28))  '　　Ｆチェックボックス名称・表示位置（Ｘ座標）
+            .mintchkNm6_Y = CInt(strData(29))      '　　Ｆチェックボックス名称・表示位置（Ｙ座標）
+            .mstrchkNm6 = strData(30)              '　　Ｆチェックボックス名称
         End With
     End Sub
 
@@ -1013,15 +1005,13 @@ Public Class mFrmSK5015
             .mintchkNm4_Y = CInt(strData(21))           '　　Ｄラジオボックス名称・表示位置（Ｙ座標）
             .mstrchkNm4 = strData(22)                   '　　Ｄラジオボックス名称
             .mblnchkNm5Flag = CBool(strData(23))        '　Ｅラジオボックス名称・表示フラグ
-            ' Positions 24 to 30 go through the same constants as in the checkbox parser, so both
-            ' parsers shift together if those values change.
-            .mintchkNm5_X = CInt(strData(C_クラスT))    '　　Ｅラジオボックス名称・表示位置（Ｘ座標）
-            .mintchkNm5_Y = CInt(strData(C_委託F))      '　　Ｅラジオボックス名称・表示位置（Ｙ座標）
-            .mstrchkNm5 = strData(C_委託T)              '　　Ｅラジオボックス名称
-            .mblnchkNm6Flag = CBool(strData(C_レポートF))     '　Ｆラジオボックス名称・表示フラグ
-            .mintchkNm6_X = CInt(strData(C_レポートT))  '　　Ｆラジオボックス名称・表示位置（Ｘ座標）
-            .mintchkNm6_Y = CInt(strData(C_レジF))      '　　Ｆラジオボックス名称・表示位置（Ｙ座標）
-            .mstrchkNm6 = strData(C_レジT)              '　　Ｆラジオボックス名称
+            .mintchkNm5_X = CInt(strData(24))    '　　Ｅラジオボックス名称・表示位置（Ｘ座標）
+            .mintchkNm5_Y = CInt(strData(25))      '　　Ｅラジオボックス名称・表示位置（Ｙ座標）
+            .mstrchkNm5 = strData(26)              '　　Ｅラジオボックス名称
+            .mblnchkNm6Flag = CBool(strData(27))     '　Ｆラジオボックス名称・表示フラグ
+            .mintchkNm6_X = CInt(strData(28))  '　　Ｆラジオボックス名称・表示位置（Ｘ座標）
+            .mintchkNm6_Y = CInt(strData(29))      '　　Ｆラジオボックス名称・表示位置（Ｙ座標）
+            .mstrchkNm6 = strData(30)              '　　Ｆラジオボックス名称
         End With
     End Sub
 
@@ -1497,13 +1487,13 @@ Public Class mFrmSK5015
         '実行ボタンを押されたときのみ
 
         With frm集計
-            .CntFP.mcntFPintPbar(C_バラ) = 0
+            .CntFP.mcntFPintPbar(1) = 0
             '表示
-            .CntFP.cntsubFP_Disp(C_F即印刷)
+            .CntFP.cntsubFP_Disp(6)
 
             'メッセージクリア
             .CntFP.mcntFPstrMsg = ""
-            .CntFP.cntsubFP_Disp(C_F印刷)
+            .CntFP.cntsubFP_Disp(5)
         End With
 
         Select Case e
@@ -1518,7 +1508,7 @@ Public Class mFrmSK5015
                 frm設定.ShowDialog()
                 frm設定.Dispose()
                 frm設定 = Nothing
-                frm集計.CntFP.cntsubFP_Disp(C_F終了)                '画面表示の戻す
+                frm集計.CntFP.cntsubFP_Disp(1)                '画面表示の戻す
 
             Case C_F実行
                 If fnc実行条件チェック() = True Then                       '実行チェック
@@ -1558,7 +1548,7 @@ Public Class mFrmSK5015
                 gFrmプリント範囲.CntFP.mcntFPstrMsg = objCommon.mstrMsg_1
             End If
             objCommon = Nothing
-            frm集計.CntFP.cntsubFP_Disp(C_F印刷)
+            frm集計.CntFP.cntsubFP_Disp(5)
             fnc実行条件チェック = False
             Exit Function
         End If
@@ -1581,8 +1571,8 @@ Public Class mFrmSK5015
 
         ' This is progress step 2. Steps 3 to 5 follow during the fetches, and step 6 comes at the
         ' end.
-        frm集計.CntFP.mcntFPintPbar(C_バラ) = 2
-        frm集計.CntFP.cntsubFP_Disp(C_F即印刷)
+        frm集計.CntFP.mcntFPintPbar(1) = 2
+        frm集計.CntFP.cntsubFP_Disp(6)
 
         '集計画面(Frm集計明細)のシート(0)からメモリデータを取得
         frmW = gFrm集計明細
@@ -1606,8 +1596,8 @@ Public Class mFrmSK5015
         frmW = Nothing
         subdtbData_To_dtbMain_Syori()
 
-        frm集計.CntFP.mcntFPintPbar(C_バラ) = 3
-        frm集計.CntFP.cntsubFP_Disp(C_F即印刷)
+        frm集計.CntFP.mcntFPintPbar(1) = 3
+        frm集計.CntFP.cntsubFP_Disp(6)
 
         Call sub客数取得_Main()
 
@@ -1799,7 +1789,7 @@ Public Class mFrmSK5015
         frmW.gPara基本(1).intGroup = 0
 
         '取得項目の指定----------------------------------------------------------------------------------
-        frmW.gPara取得(C_レジT).blnGetFlag = True            'レジ番号
+        frmW.gPara取得(30).blnGetFlag = True            'レジ番号
         frmW.gPara取得(51).blnGetFlag = True
         '明細
         frmW.gPara明細(1).blnGetFlag = True
@@ -1975,9 +1965,9 @@ Public Class mFrmSK5015
             ' 品番 is a text range. A blank From with a To at or after the run of z means all.
             If gFrmプリント範囲.txt品番From.Text = "" And gFrmプリント範囲.txt品番To.Text >= "zzzzzzzzzzzzzzz" Then
             Else
-                ' C_委託T (26) is used here as the gPara基本 slot for the 品番 range. The range itself
-                ' travels in gstrHINBANFrom and gstrHINBANTo.
-                frmW.gPara基本(C_委託T).blnWhereFlag = True
+                ' Slot 26 turns the 品番 condition on. The range itself travels in gstrHINBANFrom
+                ' and gstrHINBANTo.
+                frmW.gPara基本(26).blnWhereFlag = True
                 'Ｆｍｉ処理
                 frmW.gstrHINBANFrom = gFrmプリント範囲.txt品番From.Text
                 frmW.gstrHINBANTo = gFrmプリント範囲.txt品番To.Text
@@ -1987,20 +1977,18 @@ Public Class mFrmSK5015
         If gudt項目Data(C_カラー).mintFlag = 1 Then
             If CLng(gFrmプリント範囲.txtカラーFrom.Text) = 0 And CLng(gFrmプリント範囲.txtカラーTo.Text) >= 999 Then
             Else
-                ' C_レポートF (27) is the gPara基本 slot for the カラー range.
-                frmW.gPara基本(C_レポートF).blnWhereFlag = True
-                frmW.gPara基本(C_レポートF).lngFrom = CLng(gFrmプリント範囲.txtカラーFrom.Text)
-                frmW.gPara基本(C_レポートF).lngTo = CLng(gFrmプリント範囲.txtカラーTo.Text)
+                frmW.gPara基本(27).blnWhereFlag = True
+                frmW.gPara基本(27).lngFrom = CLng(gFrmプリント範囲.txtカラーFrom.Text)
+                frmW.gPara基本(27).lngTo = CLng(gFrmプリント範囲.txtカラーTo.Text)
             End If
         End If
 
         If gudt項目Data(C_サイズ).mintFlag = 1 Then
             If CLng(gFrmプリント範囲.txtサイズFrom.Text) = 0 And CLng(gFrmプリント範囲.txtサイズTo.Text) >= 999 Then
             Else
-                ' C_レポートT (28) is the gPara基本 slot for the サイズ range.
-                frmW.gPara基本(C_レポートT).blnWhereFlag = True
-                frmW.gPara基本(C_レポートT).lngFrom = CLng(gFrmプリント範囲.txtサイズFrom.Text)
-                frmW.gPara基本(C_レポートT).lngTo = CLng(gFrmプリント範囲.txtサイズTo.Text)
+                frmW.gPara基本(28).blnWhereFlag = True
+                frmW.gPara基本(28).lngFrom = CLng(gFrmプリント範囲.txtサイズFrom.Text)
+                frmW.gPara基本(28).lngTo = CLng(gFrmプリント範囲.txtサイズTo.Text)
             End If
         End If
 
@@ -2012,10 +2000,9 @@ Public Class mFrmSK5015
             Else
                 If CLng(gFrmプリント範囲.txt季節From.Text) = 0 And CLng(gFrmプリント範囲.txt季節To.Text) >= 999 Then
                 Else
-                    ' C_レジF (29) is the gPara基本 slot for the 季節 range.
-                    frmW.gPara基本(C_レジF).blnWhereFlag = True
-                    frmW.gPara基本(C_レジF).lngFrom = CLng(gFrmプリント範囲.txt季節From.Text)
-                    frmW.gPara基本(C_レジF).lngTo = CLng(gFrmプリント範囲.txt季節To.Text)
+                    frmW.gPara基本(29).blnWhereFlag = True
+                    frmW.gPara基本(29).lngFrom = CLng(gFrmプリント範囲.txt季節From.Text)
+                    frmW.gPara基本(29).lngTo = CLng(gFrmプリント範囲.txt季節To.Text)
                 End If
             End If
         End If
@@ -2163,7 +2150,7 @@ Public Class mFrmSK5015
 
 
     ''' <summary>
-    ''' This uses the same packing, for 季節 into slot 29 (C_レジF).
+    ''' This uses the same packing, for 季節 into slot 29.
     ''' </summary>
     Private Sub sub季節_範囲_To_集計()
         Dim intMAX As Integer                                                       '最大要素
@@ -2176,7 +2163,7 @@ Public Class mFrmSK5015
         frm集計 = gFrm集計明細
         intIndex = -1
 
-        frm集計.gPara基本(C_レジF).blnWhereFlag = True              '選択条件有効
+        frm集計.gPara基本(29).blnWhereFlag = True              '選択条件有効
 
         ReDim frm集計.mudtKISETU_SET(-1)
         frm集計.mintKISETU_Free_MAX = 0
@@ -2208,8 +2195,8 @@ Public Class mFrmSK5015
 
         Call sub集計明細_共通項目作成()
 
-        frm集計.CntFP.mcntFPintPbar(C_バラ) = 4
-        frm集計.CntFP.cntsubFP_Disp(C_F即印刷)
+        frm集計.CntFP.mcntFPintPbar(1) = 4
+        frm集計.CntFP.cntsubFP_Disp(6)
 
         '集計明細画面(Frm集計明細)のシート(0)からメモリデータを取得
         frmW = gFrm集計明細
@@ -2228,8 +2215,8 @@ Public Class mFrmSK5015
         frmW = Nothing
         subdtbData_To_dtbZ_Main_Syori()
 
-        frm集計.CntFP.mcntFPintPbar(C_バラ) = 5
-        frm集計.CntFP.cntsubFP_Disp(C_F即印刷)
+        frm集計.CntFP.mcntFPintPbar(1) = 5
+        frm集計.CntFP.cntsubFP_Disp(6)
 
         frm集計 = Nothing
     End Sub
@@ -2504,19 +2491,17 @@ Public Class mFrmSK5015
         Dim viewRowS As DataRowView
 
         With gFrmプリント範囲
-            .CntFP.mcntFPintPbar(C_基本) = 6
+            .CntFP.mcntFPintPbar(0) = 6
             .CntFP.mcntFPintPbar(1) = 1
             '表示
-            .CntFP.cntsubFP_Disp(C_F即印刷)
+            .CntFP.cntsubFP_Disp(6)
 
             'メッセージクリア
             With gobjCommDB
-                ' C_季節F (37) is passed as the message number, so changing that constant changes
-                ' which message is shown.
-                If .FncGET_MSG(C_季節F, C_季節F) = True Then
+                If .FncGET_MSG(37, 37) = True Then
                     gFrmプリント範囲.CntFP.mcntFPstrMsg = .mstrMsg_1
                 End If
-                gFrmプリント範囲.CntFP.cntsubFP_Disp(C_F印刷)
+                gFrmプリント範囲.CntFP.cntsubFP_Disp(5)
             End With
 
             '初期化
@@ -2588,8 +2573,8 @@ Public Class mFrmSK5015
 
             Call sub表示用ﾃﾞｰﾀ編集処理()
 
-            .CntFP.mcntFPintPbar(C_バラ) = 6
-            .CntFP.cntsubFP_Disp(C_F即印刷)
+            .CntFP.mcntFPintPbar(1) = 6
+            .CntFP.cntsubFP_Disp(6)
 
             viewDataS = gdtbMain.DefaultView
             newData = gdtbMain.Clone
@@ -2605,7 +2590,7 @@ Public Class mFrmSK5015
 
 
             .CntFP.mcntFPstrMsg = ""
-            .CntFP.cntsubFP_Disp(C_F印刷)
+            .CntFP.cntsubFP_Disp(5)
 
             ' sub表示用ﾃﾞｰﾀ編集処理 adds a row for every day of the range, whether or not there were
             ' sales. The count is therefore 0 only when the range holds no days.
@@ -2623,8 +2608,8 @@ Public Class mFrmSK5015
                 Else
                     .txt日付From.Focus()
                 End If
-                .CntFP.mcntFPintPbar(C_バラ) = 0
-                .CntFP.cntsubFP_Disp(C_F即印刷)
+                .CntFP.mcntFPintPbar(1) = 0
+                .CntFP.cntsubFP_Disp(6)
 
             End If
 
