@@ -87,44 +87,44 @@ Public Class mFrmSK5015_店日別売上表
             '　表示するファンクションボタンを指定
             '　表示するは「TRUE」、表示しないは「FALSE
             .mcntFPintF_FUNC(0) = True
-            .mcntFPintF_FUNC(1) = True
+            .mcntFPintF_FUNC(C_F終了) = True
 
             '　ボタンラベル定義☆
             '終了
-            .mcntFPstrL_NAME(1) = "F" & 1
-            .mcntFPstrB_NAME(1) = "終了"
-            .mcntFPcolBColor(1) = Color.LightCoral
-            .mcntFPcolFColor(1) = Color.Black
+            .mcntFPstrL_NAME(C_F終了) = "F" & C_F終了
+            .mcntFPstrB_NAME(C_F終了) = "終了"
+            .mcntFPcolBColor(C_F終了) = Color.LightCoral
+            .mcntFPcolFColor(C_F終了) = Color.Black
             '中止
-            .mcntFPintF_FUNC(3) = False
-            .mcntFPstrL_NAME(3) = "F" & 3
-            .mcntFPstrB_NAME(3) = "中止"
-            .mcntFPcolBColor(3) = Color.LightPink
-            .mcntFPcolFColor(3) = Color.Red
+            .mcntFPintF_FUNC(C_F中止) = False
+            .mcntFPstrL_NAME(C_F中止) = "F" & C_F中止
+            .mcntFPstrB_NAME(C_F中止) = "中止"
+            .mcntFPcolBColor(C_F中止) = Color.LightPink
+            .mcntFPcolFColor(C_F中止) = Color.Red
             '印刷
-            .mcntFPintF_FUNC(5) = True
-            .mcntFPstrL_NAME(5) = "F" & 5
-            .mcntFPstrB_NAME(5) = "印刷"
-            .mcntFPcolBColor(5) = gcolB表示
-            .mcntFPcolFColor(5) = gcolF表示
+            .mcntFPintF_FUNC(C_F印刷) = True
+            .mcntFPstrL_NAME(C_F印刷) = "F" & C_F印刷
+            .mcntFPstrB_NAME(C_F印刷) = "印刷"
+            .mcntFPcolBColor(C_F印刷) = gcolB表示
+            .mcntFPcolFColor(C_F印刷) = gcolF表示
             '即印刷
-            .mcntFPintF_FUNC(6) = True
-            .mcntFPstrL_NAME(6) = "F" & 6
-            .mcntFPstrB_NAME(6) = "即印刷"
-            .mcntFPcolBColor(6) = gcolB即印字
-            .mcntFPcolFColor(6) = gcolF即印字
+            .mcntFPintF_FUNC(C_F即印刷) = True
+            .mcntFPstrL_NAME(C_F即印刷) = "F" & C_F即印刷
+            .mcntFPstrB_NAME(C_F即印刷) = "即印刷"
+            .mcntFPcolBColor(C_F即印刷) = gcolB即印字
+            .mcntFPcolFColor(C_F即印刷) = gcolF即印字
             'ＰＤＦ
-            .mcntFPintF_FUNC(7) = True
-            .mcntFPstrL_NAME(7) = "F" & 7
-            .mcntFPstrB_NAME(7) = "ＰＤＦ"
-            .mcntFPcolBColor(7) = gcolBＰＤＦ
-            .mcntFPcolFColor(7) = gcolFＰＤＦ
+            .mcntFPintF_FUNC(C_FＰＤＦ) = True
+            .mcntFPstrL_NAME(C_FＰＤＦ) = "F" & C_FＰＤＦ
+            .mcntFPstrB_NAME(C_FＰＤＦ) = "ＰＤＦ"
+            .mcntFPcolBColor(C_FＰＤＦ) = gcolBＰＤＦ
+            .mcntFPcolFColor(C_FＰＤＦ) = gcolFＰＤＦ
             'ＣＳＶ
-            .mcntFPintF_FUNC(8) = True
-            .mcntFPstrL_NAME(8) = "F" & 8
-            .mcntFPstrB_NAME(8) = "ＣＳＶ"
-            .mcntFPcolBColor(8) = gcolBＣＳＶ
-            .mcntFPcolFColor(8) = gcolFＣＳＶ
+            .mcntFPintF_FUNC(C_FＣＳＶ) = True
+            .mcntFPstrL_NAME(C_FＣＳＶ) = "F" & C_FＣＳＶ
+            .mcntFPstrB_NAME(C_FＣＳＶ) = "ＣＳＶ"
+            .mcntFPcolBColor(C_FＣＳＶ) = gcolBＣＳＶ
+            .mcntFPcolFColor(C_FＣＳＶ) = gcolFＣＳＶ
             '実行
             .mcntFPintF_FUNC(C_F実行) = True
             .mcntFPstrL_NAME(C_F実行) = "F" & C_F実行
@@ -218,7 +218,6 @@ Public Class mFrmSK5015_店日別売上表
     Private Sub CntFP_cntFkey_Down(ByVal e As Integer) Handles CntFP.cntFkey_Down
 
         Dim frmWK As mFrmRptPrint
-        Dim intリターン As Integer
 
         ' Close does not leave this procedure. The code below still runs with e = 1, which matches
         ' no later case.
@@ -272,8 +271,7 @@ Public Class mFrmSK5015_店日別売上表
 
                 ' The print form opens in PDF mode only on status 0. The budget save runs either
                 ' way.
-                intリターン = subPDFFile_Out()
-                If intリターン = 0 Then
+                If fncPDFFile_Out() = 0 Then
                     gintPrintType = 3   'ＰＤＦ
                     frmWK.ShowDialog()
                     frmWK.Dispose()
@@ -331,9 +329,9 @@ Public Class mFrmSK5015_店日別売上表
     Private Sub sub更新処理()
 
         'データ更新
-        'fnc予約更新処理にて行う
+        'fnc予算更新処理にて行う
 
-        If fnc予約更新処理() = True Then
+        If fnc予算更新処理() = True Then
             If gobjCommDB.FncGET_MSG(115, 81) = True Then
                 Me.CntFP.mcntFPstrMsg = gobjCommDB.mstrMsg_1 & gobjCommDB.mstrMsg_2
             End If
@@ -352,7 +350,6 @@ Public Class mFrmSK5015_店日別売上表
     'ＣＳＶ書き出し
     Private Sub subＣＳＶ書出処理()
 
-        Dim strF_Name As String
         Dim intF_Status As Integer
 
         'ＣＳＶ　ファイル名
@@ -375,7 +372,6 @@ Public Class mFrmSK5015_店日別売上表
         gobjCommDB.mstrCSV_Write_Filter_Chk = ".CSV"
 
         gobjCommDB.pfcCSV_Write_Main()
-        strF_Name = gobjCommDB.mstrCSV_Write_File_Name
         intF_Status = gobjCommDB.mintCSV_Write_Status
 
         ' Status 0 means a file was chosen, 1 a create error, and 2 that the file exists. Any
@@ -492,22 +488,20 @@ Public Class mFrmSK5015_店日別売上表
     'ＣＳＶ書き込み（データ部）
     Private Function fncCSV_Write_Item() As Boolean
 
-        Dim intKEY_Count As Integer             'キー項目数
-        Dim longGyo_Cnt As Integer
+        Dim intGyo_Cnt As Integer
         Dim strWork As String
 
-        intKEY_Count = gdtbMain.Columns.Count
-        longGyo_Cnt = 0
+        intGyo_Cnt = 0
         gFrmプリント範囲.CntFP.mcntFPintPbar(0) = gdtbMain.Rows.Count
-        gFrmプリント範囲.CntFP.mcntFPintPbar(1) = longGyo_Cnt
+        gFrmプリント範囲.CntFP.mcntFPintPbar(1) = intGyo_Cnt
 
         ' Stays True when every row is written, including when gdtbMain has no rows.
         fncCSV_Write_Item = True
 
         For Each row As DataRow In gdtbMain.Rows
             'プログレスバー更新
-            longGyo_Cnt = longGyo_Cnt + 1
-            gFrmプリント範囲.CntFP.mcntFPintPbar(1) = longGyo_Cnt
+            intGyo_Cnt = intGyo_Cnt + 1
+            gFrmプリント範囲.CntFP.mcntFPintPbar(1) = intGyo_Cnt
             gFrmプリント範囲.CntFP.cntsubFP_Disp(6)
 
             strWork = ""
@@ -554,27 +548,27 @@ Public Class mFrmSK5015_店日別売上表
 
             Dim strkey(0) As Object
             Dim drWK As DataRow
-            Dim intKyaku00 As Decimal = 0
+            Dim decKyaku As Decimal = 0
             strkey(0) = row.Item("DATE")
             ' Rows.Find matches on gdtbKyaku's primary key, so that key must be the date. A day
             ' with no row counts as 0 customers.
             drWK = gdtbKyaku.Rows.Find(strkey)
             If drWK Is Nothing Then
-                intKyaku00 = 0
+                decKyaku = 0
             Else
-                intKyaku00 = CDec(drWK.Item("KYAKU"))
+                decKyaku = CDec(drWK.Item("KYAKU"))
             End If
-            strWork = strWork & intKyaku00.ToString & ","
+            strWork = strWork & decKyaku.ToString & ","
 
             strWork = strWork & row.Item("URI_KOSU").ToString & ","
 
-            If CDec(row.Item("URI")) = 0 Or intKyaku00 = 0 Then
+            If CDec(row.Item("URI")) = 0 Or decKyaku = 0 Then
                 strWork = strWork & Format(0, "####0.00") & ","
             Else
-                strWork = strWork & Fix(CDec(row.Item("URI")) / intKyaku00).ToString & ","
+                strWork = strWork & Fix(CDec(row.Item("URI")) / decKyaku).ToString & ","
             End If
 
-            If CDec(row.Item("URI_KOSU")) = 0 Or intKyaku00 = 0 Then
+            If CDec(row.Item("URI_KOSU")) = 0 Or decKyaku = 0 Then
                 strWork = strWork & Format(0, "###0.00") & ","
             Else
                 Dim decWK1 As Decimal   'ワーク
@@ -585,7 +579,7 @@ Public Class mFrmSK5015_店日別売上表
 
                 ' The set rate is items per customer cut to two decimals. For example, 250 items /
                 ' 80 customers = 3.125, ×100 = 312.5, truncated to 312, written as 3.12.
-                decWK1 = (CDec(row.Item("URI_KOSU")) / intKyaku00) * 100
+                decWK1 = (CDec(row.Item("URI_KOSU")) / decKyaku) * 100
                 decWK2 = Fix(decWK1)
                 decWK1 = decWK2 / 100
                 strWork = strWork & Format(decWK1, "###0.00") & ","
@@ -605,7 +599,7 @@ Public Class mFrmSK5015_店日別売上表
 
     End Function
 
-    Private Function fnc予約更新処理() As Boolean
+    Private Function fnc予算更新処理() As Boolean
 
         Dim blnReturn As Boolean
 
@@ -630,7 +624,6 @@ Public Class mFrmSK5015_店日別売上表
         blnReturn = True
 
         Dim strMsg As String = ""
-        Dim mintMsgFlg As Integer = 0
 
 
         gobjCommDB.FncGET_MSG(11, 0)
@@ -648,7 +641,7 @@ Public Class mFrmSK5015_店日別売上表
         Me.CntFP.cntsubFP_Disp(5)
 
 
-        '予約マスタの追加更新処理
+        '予算マスタの追加更新処理
 
         objYosan.mcnnMate = gobjCommDB.mcnnMate
         objYosan.mobjcommDB = gobjCommDB
@@ -723,7 +716,7 @@ Public Class mFrmSK5015_店日別売上表
 
             If blnReturn = False Then
 
-                GoTo Infunc予約更新処理
+                GoTo Infunc予算更新処理
 
             End If
 
@@ -734,7 +727,7 @@ Public Class mFrmSK5015_店日別売上表
 
         Return True
 
-Infunc予約更新処理:
+Infunc予算更新処理:
 
         objYosan = Nothing
 
@@ -757,8 +750,6 @@ Infunc予約更新処理:
         Dim i As Integer = 0
         Dim intRow As Integer = 0
 
-        i = 0
-
 
         intRow = mrs店日別売上表.ActiveMRowIndex
 
@@ -780,21 +771,18 @@ Infunc予約更新処理:
             mrs店日別売上表(gdtbMain.Rows.Count - 1, "合計＿日割＿予算").Value = CDec(mrs店日別売上表(gdtbMain.Rows.Count - 1, "合計＿日割＿予算").Value) + CDec(mrs店日別売上表(i, "日割＿予算").Value)
         Next i
 
-        i = 0
         mrs店日別売上表(gdtbMain.Rows.Count - 1, "合計＿顧客ｶｰﾄﾞ獲得件数＿目標").Value = 0
         For i = 0 To gdtbMain.Rows.Count - 1
 
             mrs店日別売上表(gdtbMain.Rows.Count - 1, "合計＿顧客ｶｰﾄﾞ獲得件数＿目標").Value = CDec(mrs店日別売上表(gdtbMain.Rows.Count - 1, "合計＿顧客ｶｰﾄﾞ獲得件数＿目標").Value) + CDec(mrs店日別売上表(i, "顧客ｶｰﾄﾞ獲得件数＿目標").Value)
         Next i
 
-        i = 0
         mrs店日別売上表(gdtbMain.Rows.Count - 1, "合計＿顧客ｶｰﾄﾞ獲得件数＿実績").Value = 0
         For i = 0 To gdtbMain.Rows.Count - 1
 
             mrs店日別売上表(gdtbMain.Rows.Count - 1, "合計＿顧客ｶｰﾄﾞ獲得件数＿実績").Value = CDec(mrs店日別売上表(gdtbMain.Rows.Count - 1, "合計＿顧客ｶｰﾄﾞ獲得件数＿実績").Value) + CDec(mrs店日別売上表(i, "顧客ｶｰﾄﾞ獲得件数＿実績").Value)
         Next i
 
-        i = 0
         mrs店日別売上表(gdtbMain.Rows.Count - 1, "合計＿ありがとう獲得件数＿実績").Value = 0
         For i = 0 To gdtbMain.Rows.Count - 1
 
@@ -810,8 +798,6 @@ Infunc予約更新処理:
         End If
         mrs店日別売上表(gdtbMain.Rows.Count - 1, "合計＿日割＿差異").Value = CDec(mrs店日別売上表(gdtbMain.Rows.Count - 1, "合計＿日割＿実績").Value) - CDec(mrs店日別売上表(gdtbMain.Rows.Count - 1, "合計＿日割＿予算").Value)
 
-        intLoop1 = 0
-        intLoop2 = 0
         dWork_Uri_Yos = 0
         ' The running budget of row k is the sum of budgets in rows 0 to k. For example, budgets
         ' 100, 200, 150 give 100, 300, 450; the last value also becomes the total.
@@ -850,9 +836,8 @@ Infunc予約更新処理:
     End Sub
 
     'PDF書き出し
-    Private Function subPDFFile_Out() As Integer
+    Private Function fncPDFFile_Out() As Integer
 
-        Dim strF_Name As String
         Dim intF_Status As Integer
 
         gobjCommDB.mstrCSV_Write_Title = "" & Replace(Replace(gHeaderTitle, "　", ""), " ", "") & "ＰＤＦ書出し"
@@ -862,7 +847,6 @@ Infunc予約更新処理:
         gobjCommDB.mstrCSV_Write_Filter_Chk = ".PDF"
 
         gobjCommDB.pfcCSV_Write_Main()
-        strF_Name = gobjCommDB.mstrCSV_Write_File_Name
         intF_Status = gobjCommDB.mintCSV_Write_Status
 
         If intF_Status = 0 Then
@@ -892,7 +876,7 @@ Infunc予約更新処理:
             Me.CntFP.cntsubFP_Disp(5)
         End If
         ' The caller treats 0 as an accepted file name and anything else as no output.
-        subPDFFile_Out = intF_Status
+        fncPDFFile_Out = intF_Status
     End Function
 
     'データ設定（通常行）
@@ -950,31 +934,31 @@ Infunc予約更新処理:
         '客数
         Dim strKEY(0) As Object
         Dim drWK As DataRow
-        Dim intKyaku00 As Decimal = 0
+        Dim decKyaku As Decimal = 0
 
         strKEY(0) = mRow_Main("DATE")
         drWK = gdtbKyaku.Rows.Find(strKEY)
         If drWK Is Nothing Then
-            intKyaku00 = 0
+            decKyaku = 0
         Else
-            intKyaku00 = CDec(drWK.Item("KYAKU"))
+            decKyaku = CDec(drWK.Item("KYAKU"))
         End If
-        mrs店日別売上表(intI, "客数").Value = intKyaku00
+        mrs店日別売上表(intI, "客数").Value = decKyaku
 
         '点数
         mrs店日別売上表(intI, "点数").Value = mRow_Main("URI_KOSU")
 
         '客単価
-        If CDec(mRow_Main("URI")) = 0 Or intKyaku00 = 0 Then
+        If CDec(mRow_Main("URI")) = 0 Or decKyaku = 0 Then
             mrs店日別売上表(intI, "客単価").Value = 0
         Else
             ' Average spend is truncated to whole units. For example, 123,456 / 100 customers =
             ' 1234.56 shows 1234.
-            mrs店日別売上表(intI, "客単価").Value = Fix(CDec(mRow_Main("URI")) / intKyaku00)
+            mrs店日別売上表(intI, "客単価").Value = Fix(CDec(mRow_Main("URI")) / decKyaku)
         End If
 
         'ｾｯﾄ率
-        If CDec(mRow_Main("URI_KOSU")) = 0 Or intKyaku00 = 0 Then
+        If CDec(mRow_Main("URI_KOSU")) = 0 Or decKyaku = 0 Then
             mrs店日別売上表(intI, "ｾｯﾄ率").Value = 0
         Else
             Dim decWK_setsu As Decimal
@@ -982,8 +966,8 @@ Infunc予約更新処理:
             decWK_setsu = 0
             decend = 0
             ' Same two-decimal truncation as the CSV set rate: 250 / 80 shows 3.12.
-            decWK_setsu = (CDec(mRow_Main("URI_KOSU")) / intKyaku00) * 100
-            decend = CInt(Fix(decWK_setsu))
+            decWK_setsu = (CDec(mRow_Main("URI_KOSU")) / decKyaku) * 100
+            decend = Fix(decWK_setsu)
             decWK_setsu = decend / 100
             mrs店日別売上表(intI, "ｾｯﾄ率").Value = decWK_setsu
         End If
@@ -1048,32 +1032,32 @@ Infunc予約更新処理:
         '客数
         Dim strKEY(0) As Object
         Dim drWK As DataRow
-        Dim intKyaku00 As Decimal
+        Dim decKyaku As Decimal
 
-        intKyaku00 = 0
+        decKyaku = 0
         ' The total row's customer count comes from the gdtbKyaku row with key 99999999, not from
         ' a sum of the day rows. If that row is absent the count is 0.
         strKEY(0) = 99999999
         drWK = gdtbKyaku.Rows.Find(strKEY)
         If drWK Is Nothing Then
-            intKyaku00 = 0
+            decKyaku = 0
         Else
-            intKyaku00 = CDec(drWK.Item("KYAKU"))
+            decKyaku = CDec(drWK.Item("KYAKU"))
         End If
-        mrs店日別売上表(intI, "合計＿客数").Value = intKyaku00
+        mrs店日別売上表(intI, "合計＿客数").Value = decKyaku
 
         '点数
         mrs店日別売上表(intI, "合計＿点数").Value = mdecTotal_Uri_Kosu
 
         '客単価
-        If mdecTotal_Uri = 0 Or intKyaku00 = 0 Then
+        If mdecTotal_Uri = 0 Or decKyaku = 0 Then
             mrs店日別売上表(intI, "合計＿客単価").Value = 0
         Else
-            mrs店日別売上表(intI, "合計＿客単価").Value = Fix(mdecTotal_Uri / intKyaku00)
+            mrs店日別売上表(intI, "合計＿客単価").Value = Fix(mdecTotal_Uri / decKyaku)
         End If
 
         'ｾｯﾄ率
-        If mdecTotal_Uri_Kosu = 0 Or intKyaku00 = 0 Then
+        If mdecTotal_Uri_Kosu = 0 Or decKyaku = 0 Then
             mrs店日別売上表(intI, "合計＿ｾｯﾄ率").Value = 0
         Else
             Dim decWK_setsu As Decimal
@@ -1082,8 +1066,8 @@ Infunc予約更新処理:
             decend = 0
             ' Same two-decimal truncation, applied to the month's items and the total customer
             ' count.
-            decWK_setsu = (mdecTotal_Uri_Kosu / intKyaku00) * 100
-            decend = CInt(Fix(decWK_setsu))
+            decWK_setsu = (mdecTotal_Uri_Kosu / decKyaku) * 100
+            decend = Fix(decWK_setsu)
             decWK_setsu = decend / 100
             mrs店日別売上表(intI, "合計＿ｾｯﾄ率").Value = decWK_setsu
         End If
