@@ -52,7 +52,7 @@ Public Class RptSK5015_Out
     ''' Evaluated once, when the instance is constructed. Rows added to gdtbMain after New are not
     ''' printed.
     ''' </summary>
-    Private mintDitailMax As Integer = ModSK5015_Main.gdtbMain.Rows.Count
+    Private mintDetailMax As Integer = ModSK5015_Main.gdtbMain.Rows.Count
     Private mintMaxPage As Integer
     Private mintPage As Integer
 
@@ -609,7 +609,7 @@ Public Class RptSK5015_Out
 
 
         '進捗バー件数初期化
-        gcntFP.mcntFPintPbar(0) = mintDitailMax
+        gcntFP.mcntFPintPbar(0) = mintDetailMax
 
 
     End Sub
@@ -619,27 +619,16 @@ Public Class RptSK5015_Out
     ''' Supplies one gdtbMain row per call. Every value is written as formatted text. Ratios are
     ''' computed here, because a summed ratio column would be meaningless.
     ''' </summary>
-    Private Sub RptSK5015_Out2_FetchData(ByVal sender As Object, ByVal eArgs As DataDynamics.ActiveReports.ActiveReport.FetchEventArgs) Handles MyBase.FetchData
-
-        Dim intMeisaiMax As Integer = gdtbMain.Columns.Count
-
-        Dim intMeisaiGyo As Integer
-        Dim ObjFldTitle() As Object
-        Dim ObjFldData() As Object
-
-        ReDim ObjFldTitle(1)
-        ReDim ObjFldData(1)
+    Private Sub RptSK5015_Out_FetchData(ByVal sender As Object, ByVal eArgs As DataDynamics.ActiveReports.ActiveReport.FetchEventArgs) Handles MyBase.FetchData
 
         Dim curKYAKU As Decimal
         Dim objKEY(0) As Object
         Dim mROW As DataRow
         Dim curPAR As Decimal
 
-        intMeisaiGyo = 0
-
         ' End of data is reached once mintI has passed the last row index. With an empty gdtbMain
         ' the first call already ends the report and no detail is printed.
-        If mintI > mintDitailMax - 1 Then
+        If mintI > mintDetailMax - 1 Then
             'データ終了
             eArgs.EOF = True
             Exit Sub
@@ -721,9 +710,7 @@ Public Class RptSK5015_Out
                 Dim curREN As Decimal = 0
                 Dim curREN1 As Decimal = 0
                 curREN = CDec(mRow_Main.Item("URI_KOSU")) / curKYAKU * 100
-                ' The intermediate is forced through Integer. A ratio above about 21.4 million
-                ' items per customer would overflow here.
-                curREN1 = CInt(Fix(curREN))
+                curREN1 = Fix(curREN)
                 curPAR = curREN1 / 100
 
                 Me.Fields("SET_RITU").Value = Format(curPAR, "###,###,##0.00")
@@ -760,14 +747,12 @@ Public Class RptSK5015_Out
         Me.Detail.AddBookmark("(店舗：" + txtTENPO_KEY.Text + ")" + Me.lblH_TENPO_NM.Text + "\(日付：" + txtP_DATE.Text + ")")
 
         '行色分け
-        Dim aColor As Color
         ' Even counts get a grey background. Because i starts at 0, the first detail row of the
         ' run is grey and rows alternate from there across stores.
         If i Mod 2 = 0 Then
             Me.Detail.BackColor = Color.Gainsboro
         Else
-            ' Odd rows get a Color that was never assigned, which is Color.Empty.
-            Me.Detail.BackColor = aColor
+            Me.Detail.BackColor = Color.Empty
         End If
         ' i counts formatted detail rows, not data rows. If a row is formatted more than once, the
         ' shading pattern shifts.
@@ -893,7 +878,7 @@ Public Class RptSK5015_Out
             Dim curREN3 As Decimal = 0
 
             curREN2 = CDec(Me.txtTENPO_URI_KOSU.Text) / curKYAKU2 * 100
-            curREN3 = CInt(Fix(curREN2))
+            curREN3 = Fix(curREN2)
             curPAR2 = curREN3 / 100
             Me.txtTENPO_SET_RITU.Text = Format(curPAR2, "###,###,##0.00")
         End If
@@ -911,16 +896,16 @@ Public Class RptSK5015_Out
         Dim dtbWork As DataTable
         Dim intSort As Integer
         Dim intmax As Integer
-        Dim Title As String
+        Dim strSort As String
 
         Dim drvData As DataRowView
 
         ' Sort expression for the DataView, sorting ascending by POSY. The surrounding spaces are
         ' part of the string as given.
-        Title = " POSY "
+        strSort = " POSY "
 
         '固定テーブル作成
-        Call subdtbTilet_New_Set(dtbTitle)
+        Call subdtbTitle_New_Set(dtbTitle)
         '検索条件の内容とキー値を格納
         intmax = -1
         ' intmax starts at -1 and is raised once per row added. Afterwards it is the index of the
@@ -933,7 +918,7 @@ Public Class RptSK5015_Out
         ' the new table's row order is the sorted order.
         dtbWork = dtbTitle.Clone
         'ソートキー
-        view.Sort = Title
+        view.Sort = strSort
 
         ' 並び順に新しいテーブルへレコードを追加
         For Each drvData In view
@@ -1002,7 +987,7 @@ Public Class RptSK5015_Out
     End Sub
 
     '検索条件テーブル初期
-    Private Sub subdtbTilet_New_Set(ByRef dtbtitle As DataTable)
+    Private Sub subdtbTitle_New_Set(ByRef dtbtitle As DataTable)
         ' Resets the table and defines its columns. Every column has a default, so a row added
         ' without a value reads "" or 0 rather than DBNull. This is what CInt(row("TOFLAG"))
         ' relies on.
@@ -1011,14 +996,12 @@ Public Class RptSK5015_Out
         dtbtitle.Columns.Add("NAME", GetType(String))
         dtbtitle.Columns.Add("POSY", GetType(Integer))
         dtbtitle.Columns.Add("FROM", GetType(String))
-        ' The column is named "To" but is written and read as "TO". DataTable column lookup falls
-        ' back to a case-insensitive match, so both refer to this column.
-        dtbtitle.Columns.Add("To", GetType(String))
+        dtbtitle.Columns.Add("TO", GetType(String))
         dtbtitle.Columns.Add("TOFLAG", GetType(Integer))
         dtbtitle.Columns("NAME").DefaultValue = ""
         dtbtitle.Columns("POSY").DefaultValue = 0
         dtbtitle.Columns("FROM").DefaultValue = ""
-        dtbtitle.Columns("To").DefaultValue = ""
+        dtbtitle.Columns("TO").DefaultValue = ""
         dtbtitle.Columns("TOFLAG").DefaultValue = 0
 
     End Sub
@@ -1265,7 +1248,7 @@ Public Class RptSK5015_Out
                             row("POSY") = .gudt項目Data(intscl).mintPosY
                             row("NAME") = Replace(.gudt項目Data(intscl).mstrName, "*", "")
                             row("FROM") = gFrmプリント範囲.txt品番From.Text
-                            row("TO") = gFrmプリント範囲.txt品番to.Text
+                            row("TO") = gFrmプリント範囲.txt品番To.Text
                             row("TOFLAG") = .gudt項目Data(intscl).mintToTxtFlag
                             dtbTitle.Rows.Add(row)
                         End If
