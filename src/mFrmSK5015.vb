@@ -354,7 +354,7 @@ Public Class mFrmSK5015
         gintIni端末 = CInt(gobjCommDB.Xml初期設定.Xml端末)                    ' 端末番号
         gstrIni端末名称 = gobjCommDB.Xml初期設定.Xml端末名称
         glngIni担当者 = CLng(gobjCommDB.Xml初期設定.Xml担当者)
-        gintInt複数起動 = CInt(gobjCommDB.Xml初期設定.Xml複数起動)              ' 多重起動
+        gintIni複数起動 = CInt(gobjCommDB.Xml初期設定.Xml複数起動)              ' 多重起動
         gstrIniオラクル = gobjCommDB.Xml初期設定.Xmlオラクル
 
         gstrIniCSV_READ_PATH = gobjCommDB.Xml初期設定.XmlCSV_READ_PATH
@@ -2246,7 +2246,7 @@ Public Class mFrmSK5015
         Dim intZ2cnt As Integer
         Dim dateZ2 As Date
 
-        Dim int月計Intexcnt As Integer
+        Dim int月計Indexcnt As Integer
         Dim rowHaki As DataRow                       'キー
 
         Dim udtWK() As UriData
@@ -2262,7 +2262,7 @@ Public Class mFrmSK5015
         gdtbDisp = gdtbMain.Clone()
 
         intM1cnt = gintStart日付
-        int月計Intexcnt = 0
+        int月計Indexcnt = 0
 
         ' The yyyymmdd integer is formatted as yyyy/mm/dd text and then implicitly converted to
         ' Date, so this parse also follows the current culture.
@@ -2279,7 +2279,7 @@ Public Class mFrmSK5015
             CASE1_ROW.Item("M_TOTAL_URI") = 0
             CASE1_ROW.Item("Z_URI") = 0
             CASE1_ROW.Item("Z_TOTAL_URI") = 0
-            CASE1_ROW.Item("INDEX") = int月計Intexcnt
+            CASE1_ROW.Item("INDEX") = int月計Indexcnt
 
             CASE1_ROW.Item("KYAKU_CARD_YOS") = 0
             CASE1_ROW.Item("KYAKU_CARD_CNT") = 0
@@ -2292,7 +2292,7 @@ Public Class mFrmSK5015
             ' date being yyyy/MM/dd, as in ja-JP. Any other pattern gives keys that are not
             ' yyyymmdd, and the loop bound no longer matches.
             intM1cnt = Replace(dateM1, "/", "")
-            int月計Intexcnt = int月計Intexcnt + 1
+            int月計Indexcnt = int月計Indexcnt + 1
         End While
 
         Dim CASE1OLD_ROW As DataRow
@@ -2309,7 +2309,7 @@ Public Class mFrmSK5015
 
             If CASE1OLD_ROW Is Nothing Then
             Else
-                int月計Intexcnt = CASE1OLD_ROW.Item("INDEX")
+                int月計Indexcnt = CASE1OLD_ROW.Item("INDEX")
                 intM2cnt = intM1cnt
                 dateM2 = Format(intM1cnt, "0000/00/00")
 
@@ -2323,12 +2323,12 @@ Public Class mFrmSK5015
                     CASE1_ROW = gdtbMain.Rows.Find(intKEY)
                     If CASE1_ROW Is Nothing Then
                     Else
-                        udtWK(int月計Intexcnt).decM_Total_Uri_Yos += CDec(CASE1_ROW.Item("URI_YOS"))
-                        udtWK(int月計Intexcnt).decM_Total_Uri += CDec(CASE1_ROW.Item("URI"))
+                        udtWK(int月計Indexcnt).decM_Total_Uri_Yos += CDec(CASE1_ROW.Item("URI_YOS"))
+                        udtWK(int月計Indexcnt).decM_Total_Uri += CDec(CASE1_ROW.Item("URI"))
                     End If
                     dateM2 = dateM2.AddDays(1)
                     intM2cnt = Replace(dateM2, "/", "")
-                    int月計Intexcnt = int月計Intexcnt + 1
+                    int月計Indexcnt = int月計Indexcnt + 1
                 End While
             End If
 
@@ -2345,7 +2345,7 @@ Public Class mFrmSK5015
         gdtbZ_Disp = gdtbZ_Main.Clone()
 
         intZ1cnt = gintStart昨年日付
-        int月計Intexcnt = 0
+        int月計Indexcnt = 0
 
         dateZ1 = Format(gintStart昨年日付, "0000/00/00")
         While intZ1cnt <= gintEnd昨年日付
@@ -2354,19 +2354,19 @@ Public Class mFrmSK5015
             CASE2_ROW.Item("Z_URI") = 0
             CASE2_ROW.Item("Z_TOTAL_URI") = 0
 
-            CASE2_ROW.Item("INDEX") = int月計Intexcnt
+            CASE2_ROW.Item("INDEX") = int月計Indexcnt
 
             gdtbZ_Disp.Rows.Add(CASE2_ROW)
 
             dateZ1 = dateZ1.AddDays(1)
             intZ1cnt = Replace(dateZ1, "/", "")
-            int月計Intexcnt = int月計Intexcnt + 1
+            int月計Indexcnt = int月計Indexcnt + 1
         End While
         Dim CASE2OLD_ROW As DataRow
 
         intM1cnt = 0
         intM2cnt = 0
-        int月計Intexcnt = 0
+        int月計Indexcnt = 0
 
         ' udtW gets one slot more than last year's day count. The merge indexes it by the
         ' current-year day position, so a current range one day longer than last year's still
@@ -2382,7 +2382,7 @@ Public Class mFrmSK5015
 
             If CASE2OLD_ROW Is Nothing Then
             Else
-                int月計Intexcnt = CASE2OLD_ROW.Item("INDEX")
+                int月計Indexcnt = CASE2OLD_ROW.Item("INDEX")
 
                 intZ2cnt = intZ1cnt
                 dateZ2 = Format(intZ1cnt, "0000/00/00")
@@ -2395,12 +2395,12 @@ Public Class mFrmSK5015
                     CASE2_ROW = gdtbZ_Main.Rows.Find(intKEY)
                     If CASE2_ROW Is Nothing Then
                     Else
-                        udtW(int月計Intexcnt).decZ_Total_Uri += CDec(CASE2_ROW.Item("Z_URI"))
+                        udtW(int月計Indexcnt).decZ_Total_Uri += CDec(CASE2_ROW.Item("Z_URI"))
                     End If
                     dateZ2 = dateZ2.AddDays(1)
                     intZ2cnt = Replace(dateZ2, "/", "")
 
-                    int月計Intexcnt = int月計Intexcnt + 1
+                    int月計Indexcnt = int月計Indexcnt + 1
                 End While
 
             End If
@@ -2413,7 +2413,7 @@ Public Class mFrmSK5015
         gdtbWork = gdtbMain.Clone()
         intM1cnt = gintStart日付                                    '本年用初期値
         intZ1cnt = gintStart昨年日付                                '昨年用初期値
-        int月計Intexcnt = 0                                       '月計インデクス用初期値
+        int月計Indexcnt = 0                                       '月計インデクス用初期値
         dateM1 = Format(gintStart日付, "0000/00/00")                '本年用初期値
         dateZ1 = Format(gintStart昨年日付, "0000/00/00")            '昨年用初期値
 
@@ -2441,9 +2441,9 @@ Public Class mFrmSK5015
                 dROW.Item("KYAKU_CARD_CNT") = CASE1_ROW.Item("KYAKU_CARD_CNT")
                 dROW.Item("ARIGATOU_CNT") = CASE1_ROW.Item("ARIGATOU_CNT")
             End If
-            dROW.Item("M_TOTAL_URI_YOS") = udtWK(int月計Intexcnt).decM_Total_Uri_Yos
-            dROW.Item("M_TOTAL_URI") = udtWK(int月計Intexcnt).decM_Total_Uri
-            dROW.Item("Z_TOTAL_URI") = udtW(int月計Intexcnt).decZ_Total_Uri
+            dROW.Item("M_TOTAL_URI_YOS") = udtWK(int月計Indexcnt).decM_Total_Uri_Yos
+            dROW.Item("M_TOTAL_URI") = udtWK(int月計Indexcnt).decM_Total_Uri
+            dROW.Item("Z_TOTAL_URI") = udtW(int月計Indexcnt).decZ_Total_Uri
 
             ' intZ1cnt advances in step with the current-year date, so each day is paired with the
             ' day at the same position in last year's range. When gdtbZ_Main has no row for that
@@ -2462,7 +2462,7 @@ Public Class mFrmSK5015
             intM1cnt = Replace(dateM1, "/", "")                  '本年
             dateZ1 = dateZ1.AddDays(1)                           '１日加算
             intZ1cnt = Replace(dateZ1, "/", "")                  '昨年
-            int月計Intexcnt = int月計Intexcnt + 1                       '月計用
+            int月計Indexcnt = int月計Indexcnt + 1                       '月計用
 
         End While
 
