@@ -80,18 +80,21 @@ Public Class FetchTests
     <Fact>
     Public Sub F12_WithWrongMonth_ShowsMessage17AndNoSheet()
         ProgramDriver.PrepareIni()
-        Using prg As New ProgramDriver
-            prg.Start()
-            Dim frm = prg.WaitFor(Of Frmプリント範囲.mFrmプリント範囲)()
-            prg.Run(frm, Sub()
-                             frm.txt店舗From.Text = "1"
-                             frm.txt年月From.Text = "2026/13"
-                         End Sub)
-            prg.Post(frm, Sub() frm.CntFP.cntFkey_Down_Chk(12))
-            Threading.Thread.Sleep(1500)
-            Assert.Equal("入力項目に誤りがあります。確認してください。", prg.Read(frm, Function() frm.CntFP.mlblMsg.Text))
-            Assert.DoesNotContain(Application.OpenForms.Cast(Of Form)(), Function(f) TypeOf f Is mFrmSK5015_店日別売上表)
-        End Using
+        '店舗に "/" があるときも数字でない入力として止まる
+        For Each strInput In {({"1", "2026/13"}), ({"2026/", "2026/10"})}
+            Using prg As New ProgramDriver
+                prg.Start()
+                Dim frm = prg.WaitFor(Of Frmプリント範囲.mFrmプリント範囲)()
+                prg.Run(frm, Sub()
+                                 frm.txt店舗From.Text = strInput(0)
+                                 frm.txt年月From.Text = strInput(1)
+                             End Sub)
+                prg.Post(frm, Sub() frm.CntFP.cntFkey_Down_Chk(12))
+                Threading.Thread.Sleep(1500)
+                Assert.Equal("入力項目に誤りがあります。確認してください。", prg.Read(frm, Function() frm.CntFP.mlblMsg.Text))
+                Assert.DoesNotContain(Application.OpenForms.Cast(Of Form)(), Function(f) TypeOf f Is mFrmSK5015_店日別売上表)
+            End Using
+        Next
     End Sub
 
     <Fact>

@@ -428,7 +428,7 @@ Namespace Frmプリント範囲
                     End If
                     txt.Text = dtm.ToString("yyyy\/MM\/dd")
                 Case Else
-                    If Not Long.TryParse(strData, NumberStyles.None, CultureInfo.InvariantCulture, lngData) Then
+                    If Not Long.TryParse(txt.Text.Trim, NumberStyles.None, CultureInfo.InvariantCulture, lngData) Then
                         strMsg = fnc項目名(intKey) & "は数字で入力してください。"
                         Return False
                     End If
